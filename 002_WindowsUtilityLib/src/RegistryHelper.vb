@@ -1,0 +1,241 @@
+Imports System
+Imports Microsoft.Win32
+Imports System.Text
+
+
+''' <summary>
+''' Holds one base key and one working key. Every operation reopens the working key from its path,
+''' so an instance only ever refers to the key used last.
+''' </summary>
+Public Class RegistryHelper
+
+  Private objRegBaseKey As RegistryKey
+  ' private member to hold the BaseRegKeyObject
+  Private objRegKey As RegistryKey
+  ' private member to hold the RegKeyObject
+
+  ' constants used for comparing values
+
+  Private Const REG_BINARY As String = "System.Byte[]"
+  ''' <summary>
+  ''' These texts are compared against value.GetType().ToString(). REG_SZ and REG_EXPAND_SZ share
+  ''' one text, so expandable strings are treated as plain strings; GetValue returns them already
+  ''' expanded.
+  ''' </summary>
+  Private Const REG_DWORD As String = "System.Int32"
+  Private Const REG_SZ As String = "System.String"
+  Private Const REG_EXPAND_SZ As String = "System.String"
+  Private Const REG_MULTI_SZ As String = "System.String[]"
+
+  Public Enum BaseKeyReference
+    HKEY_CLASSES_ROOT
+    HKEY_CURRENT_USER
+    HKEY_LOCAL_MACHINE
+    HKEY_USERS
+    HKEY_CURRENT_CONFIG
+  End Enum
+
+  Sub New(ByVal baseKey As BaseKeyReference)
+    Select Case baseKey
+      Case BaseKeyReference.HKEY_CLASSES_ROOT
+        objRegBaseKey = Registry.ClassesRoot
+      Case BaseKeyReference.HKEY_CURRENT_USER
+        objRegBaseKey = Registry.CurrentUser
+      Case BaseKeyReference.HKEY_LOCAL_MACHINE
+        objRegBaseKey = Registry.LocalMachine
+      Case BaseKeyReference.HKEY_USERS
+        objRegBaseKey = Registry.Users
+      Case BaseKeyReference.HKEY_CURRENT_CONFIG
+        objRegBaseKey = Registry.CurrentConfig
+    End Select
+  End Sub
+
+  Public Sub SetRegistryKeyObject(ByVal keyPath As String)
+    ' The key is opened writable even for reads, so reading needs write access. A missing key
+    ' raises RegistryKeyNotFound instead of leaving objRegKey Nothing.
+    objRegKey = objRegBaseKey.OpenSubKey(keyPath, True)
+    If IsNothing(objRegKey) Then
+      Throw New RegistryHelperExceptions.RegistryKeyNotFound("RegistryKey Not Found")
+    End If
+  End Sub
+
+  Public Sub Dispose()
+    ' Closes only the key opened last; the base key stays open.
+    If Not IsNothing(objRegKey) Then
+      objRegKey.Close()
+    End If
+  End Sub
+
+  Public Function GetRegistryKeyPath() As String
+    Return objRegKey.Name
+  End Function
+
+  Public Function GetKeyValue(ByVal keyPath As String, ByVal keyName As String) As String
+    SetRegistryKeyObject(keyPath)
+
+    Return ConvertValueToString(objRegKey.GetValue(keyName))
+  End Function
+
+  Private Function GetListOfKeyNames(ByVal keyPath As String) As String()
+    SetRegistryKeyObject(keyPath)
+    Return objRegKey.GetValueNames()
+
+  End Function
+
+  Public Function GetListOfKeyNameValuePairs(ByVal keyPath As String) As Hashtable
+    SetRegistryKeyObject(keyPath)
+    Dim htNameValue As Hashtable
+    Dim i As Integer
+    Dim arrNames As String()
+    arrNames = objRegKey.GetValueNames()
+    htNameValue = New Hashtable()
+    For i = 0 To arrNames.Length - 1
+      ' The default text is returned only if a value disappears between GetValueNames and
+      ' GetValue.
+      htNameValue.Add(arrNames(i), ConvertValueToString(objRegKey.GetValue(arrNames(i), "Key name does not exist")))
+    Next
+    Return htNameValue
+  End Function
+  Public Function GetListOfSubKeyNames(ByVal keyPath As String) As String()
+    SetRegistryKeyObject(keyPath)
+    Return objRegKey.GetSubKeyNames()
+  End Function
+
+  Public Function GetListOfNamesForGivenValue(ByVal keypath As String, ByVal value As String) As String()
+    SetRegistryKeyObject(keypath)
+    Dim i, j As Integer
+    Dim arrNames, arrNamesTemp As String()
+    arrNames = objRegKey.GetValueNames()
+    ' ReDim to -1 gives an empty array. A key with no values, or with no matching value,
+    ' therefore yields a zero-length result, not Nothing.
+    ReDim arrNamesTemp(arrNames.Length - 1)
+    For i = 0 To arrNames.Length - 1
+      If Me.ConvertValueToString(objRegKey.GetValue(arrNames(i))) = value Then
+        arrNamesTemp(j) = arrNames(i)
+        j = j + 1
+      End If
+    Next
+    ReDim Preserve arrNamesTemp(j - 1)
+    Return arrNamesTemp
+  End Function
+
+  Private Function ConvertValueToString(ByVal value As Object) As String
+    If Not IsNothing(value) Then
+      ' Types with no case here, such as Long for QWORD values, return Nothing, the same as a
+      ' missing value.
+      Select Case value.GetType().ToString()
+        Case REG_BINARY
+          Return ConvertBinaryToString(value)
+        Case REG_DWORD
+          Return ConvertDWordToString(value)
+        Case REG_MULTI_SZ
+          Return ConvertStringArrayToString(value)
+        Case REG_SZ, REG_EXPAND_SZ
+          Return value.ToString()
+        Case Else
+      End Select
+    End If
+  End Function
+
+
+  Private Function ConvertStringArrayToString(ByVal value As Object) As String
+    Dim i As Integer
+    Dim objArr As StringBuilder
+    objArr = New StringBuilder("")
+    For i = 0 To CInt(value.Length - 1)
+      ' Each element is followed by a space, including the last, so {"a","b"} gives "a b ".
+      objArr.Append(value(i) + " ")
+    Next
+    Return objArr.ToString
+  End Function
+
+  Private Function ConvertBinaryToString(ByVal value As Object) As String
+    Dim i As Integer
+    Dim objArr As StringBuilder
+    objArr = New StringBuilder("")
+    For i = 0 To CInt(value.Length - 1)
+      ' Hex does not pad, so bytes 10 and 255 give "A FF ".
+      objArr.Append(Hex((Convert.ToInt32(value(i)))) & " ")
+    Next
+    Return objArr.ToString
+  End Function
+
+  Private Function ConvertDWordToString(ByVal value As Object) As String
+    Return CStr(value)
+  End Function
+
+  Public Sub CreateNewKey(ByVal keyPath As String, ByVal newKeyName As String)
+    SetRegistryKeyObject(keyPath)
+    objRegKey.CreateSubKey(newKeyName)
+
+  End Sub
+
+  Public Sub CreateNameValuePair(ByVal keyPath As String, ByVal name As String, ByVal value As Object)
+    SetRegistryKeyObject(keyPath)
+    ' The conversion is chosen by the runtime type of value, so a String is written unchanged as
+    ' REG_SZ.
+    objRegKey.SetValue(name, ConvertToRegistryDataTypeFromString(value))
+  End Sub
+
+  Public Sub AddListOfNameValuePairsToKeyPath(ByVal keyPath As String, ByVal htNameValue As Hashtable)
+    Dim objEnumHash As IDictionaryEnumerator
+    objEnumHash = htNameValue.GetEnumerator()
+    SetRegistryKeyObject(keyPath)
+    While objEnumHash.MoveNext()
+      ' Values are written without conversion; the registry type follows each value's .NET type.
+      objRegKey.SetValue(CStr(objEnumHash.Key), objEnumHash.Value)
+    End While
+  End Sub
+
+  Private Function ConvertToRegistryDataTypeFromString(ByVal value As Object) As Object
+    If Not IsNothing(value) Then
+      Select Case value.GetType().ToString()
+        Case REG_BINARY
+          Return GetByteFromString(CStr(value))
+        Case REG_DWORD
+          Return GetDWORDFromString(CStr(value))
+        Case REG_MULTI_SZ
+          Return GetFormattedString(CStr(value))
+      End Select
+    End If
+    Return value
+  End Function
+
+  Private Function GetByteFromString(ByVal objstr As String) As Byte()
+    Dim i As Integer
+    Dim binaryTemp As Byte()
+    Dim arrStr As String()
+    Dim str As String = objstr
+    ' Expects hex byte texts separated by single spaces. Any empty item makes Byte.Parse throw
+    ' FormatException.
+    arrStr = str.Split(New Char() {" "c})
+    ReDim binaryTemp(arrStr.Length - 1)
+    For i = 0 To arrStr.Length - 1
+      binaryTemp(i) = Byte.Parse(arrStr(i), System.Globalization.NumberStyles.HexNumber)
+    Next
+    Return binaryTemp
+  End Function
+
+  Private Function GetDWORDFromString(ByVal objstr As String) As Integer
+    ' Parsed as hex, so "10" gives 16.
+    Return Integer.Parse(objstr, System.Globalization.NumberStyles.HexNumber)
+  End Function
+
+  Private Function GetFormattedString(ByVal str As String) As String
+    Dim j As Integer
+    Dim caStr As Char()
+    caStr = str.ToCharArray()
+    Dim sb As StringBuilder
+    sb = New StringBuilder("")
+    For i As Integer = 0 To caStr.Length - 1
+      ' Adds a space after every second character, so "abcde" gives "ab cd e".
+      j = i Mod 2
+      If j = 0 Then
+        sb.Append(caStr(i))
+      Else
+        sb.Append(caStr(i) & " ")
+      End If
+    Next
+    Return sb.ToString()
+  End Function
+End Class

@@ -1,0 +1,61 @@
+''' <summary>
+''' Modal prompt for one over-long user name. The caller reads UserInput after ShowDialog returns,
+''' so the value must be set before the form is disposed.
+''' </summary>
+Public Class TruncateUsernameMessage
+    Inherits System.Windows.Forms.Form
+
+    ''' <summary>
+    ''' The caller compares UserInput by number, so this order is fixed: Yes=0, No=1, YesToAll=2,
+    ''' NoToAll=3. 0 and 1 mean ask again for the next user, and 0 and 2 mean truncate.
+    ''' </summary>
+    Public Enum BTNCLICK
+        Yes
+        No
+        YesToAll
+        NoToAll
+    End Enum
+
+    Public UserInput As Integer
+
+    Private Sub TruncateUsernameMessage_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+
+        ' Closing the window without pressing a button leaves 0, which the caller treats as Yes.
+        UserInput = 0
+
+
+    End Sub
+
+    Public Sub UpdateMsgLabelwithUname(ByVal Username As String)
+        Me.MessageLabel.Text = "The username " & Username & " exceeds the length limits. Do you want to truncate it and migrate the user name? Press:" & Chr(13) & Chr(10)
+        Me.MessageLabel.Text &= "[Yes] to truncate this user" & Chr(13) & Chr(10) & "[No] to skip this user from migrating." & Chr(13) & Chr(10) & "[Yes to All] to truncate all such user and do not show this message again." & Chr(13) & Chr(10)
+        Me.MessageLabel.Text &= "[No to All] to skip this and all such users from migrating."
+    End Sub
+    Private Sub ButtonYes_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonYes.Click
+        UserInput = CType(BTNCLICK.Yes, Integer)
+        ' Dispose ends ShowDialog. UserInput is a plain field, so it can still be read from the
+        ' disposed form.
+        Me.Dispose()
+    End Sub
+    Private Sub ButtonNo_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonNo.Click
+        UserInput = CType(BTNCLICK.No, Integer)
+        Me.Dispose()
+    End Sub
+    Private Sub ButtonYestoAll_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonYestoAll.Click
+        UserInput = CType(BTNCLICK.YesToAll, Integer)
+        Me.Dispose()
+    End Sub
+    Private Sub ButtonNotoAll_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonNotoAll.Click
+        UserInput = CType(BTNCLICK.NoToAll, Integer)
+        Me.Dispose()
+    End Sub
+
+    Protected Overrides ReadOnly Property CreateParams() As System.Windows.Forms.CreateParams
+        Get
+            Dim cp As System.Windows.Forms.CreateParams = MyBase.CreateParams
+            cp.ClassStyle = &H208
+            Return cp
+        End Get
+    End Property
+
+End Class
