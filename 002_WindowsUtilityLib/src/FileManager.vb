@@ -93,4 +93,14 @@ Public Class FileManager
         End Try
     End Function
 
+    Public Shared Sub GetFileListOfGivenExtension(ByVal extension As String, ByVal folderPath As String, ByVal fileList As ArrayList)
+        Dim folder As New DirectoryInfo(folderPath)
+        For Each fileInfo As FileInfo In folder.GetFiles("*." + extension)
+            fileList.Add(fileInfo.FullName)
+        Next
+        For Each subFolder As DirectoryInfo In folder.GetDirectories
+            GetFileListOfGivenExtension(extension, subFolder.FullName, fileList)
+        Next
+    End Sub
+
 End Class

@@ -25,7 +25,14 @@ Public Class IISHelper
     Public Enum IISSERVICES As Integer
         WEB = 0
         FTP = 1
+        W3SVC = WEB
+        WWW_DATA = WEB
+        HTTP = WEB
     End Enum
+
+    Public Sub New(ByVal serverName As String, ByVal webSite As String)
+        Me.New(serverName, webSite, False, IISSERVICES.WEB)
+    End Sub
 
     ''' <summary>
     ''' Service type and name must be set first because GetSiteIDFromName builds its paths from

@@ -33,7 +33,13 @@ Public Class RegistryHelper
     HKEY_LOCAL_MACHINE
     HKEY_USERS
     HKEY_CURRENT_CONFIG
+    LocalMachine = HKEY_LOCAL_MACHINE
+    minonexBaseKeyRef = HKEY_LOCAL_MACHINE
   End Enum
+
+  Sub New()
+    Me.New(BaseKeyReference.HKEY_LOCAL_MACHINE)
+  End Sub
 
   Sub New(ByVal baseKey As BaseKeyReference)
     Select Case baseKey
@@ -163,6 +169,11 @@ Public Class RegistryHelper
   Private Function ConvertDWordToString(ByVal value As Object) As String
     Return CStr(value)
   End Function
+
+  Public Sub Deletevalue(ByVal keyPath As String, ByVal valueName As String)
+    SetRegistryKeyObject(keyPath)
+    objRegKey.DeleteValue(valueName, False)
+  End Sub
 
   Public Sub CreateNewKey(ByVal keyPath As String, ByVal newKeyName As String)
     SetRegistryKeyObject(keyPath)

@@ -263,7 +263,7 @@ Public Class Utility
     ' The search is case-sensitive and takes the last "\bin", so "C:\Tool\bin\Debug" gives
     ' "C:\Tool". If "\bin" is absent, LastIndexOf yields -1 and Substring throws
     ' ArgumentOutOfRangeException.
-    Dim UltimatePath As String = Path.Substring(0, Path.LastIndexOf("\bin"))
+    Dim UltimatePath As String = Path.Substring(0, Path.LastIndexOf(IO.Path.DirectorySeparatorChar & "bin"))
     Return UltimatePath
   End Function
 
@@ -293,7 +293,7 @@ Public Class Utility
     ' therefore be started with its current directory at or below the tool's "\bin" folder;
     ' otherwise Substring throws, as in GetToolPathForUI.
     Dim Path As String = Environment.CurrentDirectory
-    Dim UltimatePath As String = Path.Substring(0, Path.LastIndexOf("\bin"))
+    Dim UltimatePath As String = Path.Substring(0, Path.LastIndexOf(IO.Path.DirectorySeparatorChar & "bin"))
     Return UltimatePath
 
   End Function
