@@ -12,7 +12,7 @@ Imports System.Runtime.Serialization.Formatters.Binary
 Imports System.Text
 Imports System.Data.SqlClient
 Imports System.Security.Cryptography
-Imports Interop.CERTOBJLib
+Imports CERTOBJLib
 Imports System.Collections
 Imports WindowsUtilityLib
 

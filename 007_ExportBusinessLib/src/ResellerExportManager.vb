@@ -226,7 +226,7 @@ Public Class ResellerExportManager
         Dim resellerSiteList() As String
         Dim regHelper As New RegistryHelper
         Dim objSiteOwnerData As ServerExportManager.SiteOwnerData
-        Dim listofAllSites As ArrayList = GetListOfSites()
+        Dim listofAllSites As Array = GetListOfSites()
 
         For Each objSiteOwnerData In listofAllSites
             If (regHelper.GetKeyValue("SOFTWARE\Minonex\WEBppliance\domains\" _
