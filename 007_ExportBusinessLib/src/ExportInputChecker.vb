@@ -203,7 +203,7 @@ Public Class ExportInputChecker
         End If
     End Sub
     Private Sub CheckIfSetupExcelFilePresent()
-        If (FileManager.IsFilePresent(m_ToolPath + "\EXCELTEMPLATES\Minonex_Data.xls") = False) Then
+        If (FileManager.IsFilePresent(m_ToolPath + "\ExcelTemplates\Minonex_Data.xls") = False) Then
             Throw New InputCheckerExceptions.SetUpExceptions("Minonex Export Utility setup has some missing files.Please reinstall the utility.")
         End If
     End Sub
