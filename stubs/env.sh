@@ -16,4 +16,5 @@ export MINONEX_METABASE="$minonex_scratch/metabase.xml"
 export MINONEX_CERTSTORE="$minonex_scratch/certstore"
 export MINONEX_ACCOUNTS="$minonex_scratch/accounts.xml"
 export MINONEX_CONFIGDB="$minonex_scratch/configdb"
+export MINONEX_SYSTEMDIR="$minonex_scratch/system32"
 case ":$PATH:" in *":$minonex_stubs/Notepad:"*) ;; *) export PATH="$minonex_stubs/Notepad:$PATH" ;; esac

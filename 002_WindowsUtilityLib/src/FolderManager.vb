@@ -90,8 +90,9 @@ Public Class FolderManager
 
     Private Shared Function IsFileExistsInExcludeFileList(ByVal filePath As String, ByVal excludeFileList As ArrayList) As Boolean
         If IsNothing(excludeFileList) Then Return False
-        ' ArrayList.Contains uses string equality, so matching is exact and case-sensitive.
-        If (excludeFileList.Contains(filePath)) Then
+        ' String equality, so matching is exact and case-sensitive. Entries are built with "\", the
+        ' file system's paths use the platform's separator.
+        If (Array.Exists(excludeFileList.ToArray(), Function(entry) CStr(entry).Replace("\"c, Path.DirectorySeparatorChar) = filePath)) Then
             Return True
         Else
             Return False
@@ -100,7 +101,7 @@ Public Class FolderManager
 
     Private Shared Function IsFolderExistsInExcludeFolderList(ByVal folderPath As String, ByVal excludeFolderList As ArrayList) As Boolean
         If IsNothing(excludeFolderList) Then Return False
-        If (excludeFolderList.Contains(folderPath)) Then
+        If (Array.Exists(excludeFolderList.ToArray(), Function(entry) CStr(entry).Replace("\"c, Path.DirectorySeparatorChar) = folderPath)) Then
             Return True
         Else
             Return False

@@ -144,6 +144,8 @@ Public Class Utility
     ' The result is the system directory, then "\dns\etc\", then the domain name as given, then
     ' ".hosts". The domain name is not checked, so separators inside it change the path.
     Dim sysDir As String = Environment.SystemDirectory
+    ' Mono has no system directory (it is empty); the setting MINONEX_SYSTEMDIR names the folder then.
+    If sysDir = "" Then sysDir = Environment.GetEnvironmentVariable("MINONEX_SYSTEMDIR")
     Dim importPath As String = "\dns\etc\"
     Dim extension As String = ".hosts"
     Return sysDir & importPath & domainName & extension

@@ -18,7 +18,7 @@ Public Class DataManager
     Private m_ExcludeFileList As ArrayList = New ArrayList()
     Private m_domainname As String
     ''' <summary>
-    ''' This holds the upper-cased paths of custom error files inside the site path. The
+    ''' This holds the paths of custom error files inside the site path, as IIS names them. The
     ''' constructor fills it, and CopyWWWServiceData reads it.
     ''' </summary>
     Private errorFileList As ArrayList = New ArrayList
@@ -27,9 +27,9 @@ Public Class DataManager
         MyBase.New(domainName, "DataManager", targetPath)
         ServerExportManager.m_objExportLog.AddToLog(LogResourceIDConstants.Log_Export_Appliance_Ctor_Start, True)
         Dim regHelper As New RegistryHelper(RegistryHelper.BaseKeyReference.LocalMachine)
-        ' Every source path in this class is built from DataFullPath, read from the site's
+        ' Every source path in this class is built from dataFullPath, read from the site's
         ' registry key.
-        Me.m_SourcePath = regHelper.GetKeyValue("SOFTWARE\Minonex\WEBppliance\domains\" & domainName, "DataFullPath")
+        Me.m_SourcePath = regHelper.GetKeyValue("SOFTWARE\Minonex\WEBppliance\domains\" & domainName, "dataFullPath")
         ' All exported data goes under targetPath\Services\WebHosting_2.0.0.
         Me.m_TargetPath = targetPath & "\Services\WebHosting_2.0.0"
         m_Services = services
@@ -74,13 +74,13 @@ Public Class DataManager
         ' .ldf and .mdf files under the mysql folder go into the file exclude list. That list
         ' is passed to every copy, including the MySQL copies, so these files are never
         ' exported.
-        FileManager.GetFileListOfGivenExtension("ldf", m_SourcePath.ToUpper & "\mysql", ldfFileList)
+        FileManager.GetFileListOfGivenExtension("ldf", m_SourcePath & "\mysql", ldfFileList)
         Dim ldfFiles As Array = ldfFileList.ToArray
         For i = 0 To ldfFiles.Length - 1
             m_ExcludeFileList.Add(ldfFiles(i).ToString.ToUpper)
         Next
         Dim mdfFileList As New ArrayList
-        FileManager.GetFileListOfGivenExtension("mdf", m_SourcePath.ToUpper & "\mysql", mdfFileList)
+        FileManager.GetFileListOfGivenExtension("mdf", m_SourcePath & "\mysql", mdfFileList)
         Dim mdfFiles As Array = mdfFileList.ToArray
         For i = 0 To mdfFiles.Length - 1
             m_ExcludeFileList.Add(mdfFiles(i).ToString.ToUpper)
@@ -101,7 +101,7 @@ Public Class DataManager
                 ' location.
                 If customErrorListFromRegistry(i).ToString.StartsWith(m_SourcePath) Then
                     m_ExcludeFileList.Add(customErrorListFromRegistry(i).ToString.ToUpper)
-                    errorFileList.Add(customErrorListFromRegistry(i).ToString.ToUpper)
+                    errorFileList.Add(customErrorListFromRegistry(i).ToString)
                 End If
             Next
         End If
@@ -159,7 +159,7 @@ Public Class DataManager
         Else
             ' With FTP disabled, ftproot is still exported, but into the file-system data,
             ' because CopyFSData excluded it.
-            FolderManager.CopyFolder(m_sourcePath & "\InetPub\ftproot", m_targetPath & "\fsdata\inetpub", m_ExcludeFolderList, m_ExcludeFileList)
+            FolderManager.CopyFolder(m_sourcePath & "\InetPub\ftproot", m_targetPath & "\fsdata\InetPub", m_ExcludeFolderList, m_ExcludeFileList)
         End If
         ServerExportManager.m_objExportLog.AddToLog(LogResourceIDConstants.Log_Export_Appliance_CopyFTPData_End, True, m_domainname)
     End Sub
@@ -186,7 +186,7 @@ Public Class DataManager
         fileManagerData(0) = domainNameSuffix
 
         If IsServiceEnabled(SiteExportManager.ServiceType.mysql, m_Services) Then
-            FolderManager.CreateFolder("mysql", m_targetPath & "\fsdata")
+            FolderManager.CreateFolder("mysql_data", m_targetPath & "\mysql_1.5.0")
             FolderManager.CopyFilesAndFolders(m_sourcePath & "\mysql\", m_targetPath & "\mysql_1.5.0\mysql_data", m_ExcludeFolderList, m_ExcludeFileList)
         Else
             FolderManager.CopyFolder(m_sourcePath & "\mysql", m_targetPath & "\fsdata", Nothing, m_ExcludeFileList)

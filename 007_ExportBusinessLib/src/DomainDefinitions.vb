@@ -202,7 +202,7 @@ Public Class FTPServiceData
         ' Each lookup returns Nothing for a key that is absent from the collection. The
         ' implicit conversion then gives False for Boolean fields, 0 for numeric fields and
         ' Nothing for String fields. No error is raised.
-        m_Status = myValueCollection("Status ")
+        m_Status = myValueCollection("Status")
         m_MessageMaxClients = myValueCollection("MessageMaxClients")
         m_AnonymousConnections = myValueCollection("AnonymousConnections")
         m_IISPermWrite = myValueCollection("IISPermWrite")

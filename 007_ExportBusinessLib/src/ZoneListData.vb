@@ -63,6 +63,10 @@ Public Class ZoneListData
        Private Function GetZoneListData() As Hashtable
            ServerExportManager.m_objExportLog.AddToLog(2524, True, Nothing, m_DomainName, Nothing)
            Dim zoneListData As New Hashtable
+           ' One entry per zone parsed from the DNS file: the zone name and its records.
+           For Each zone As ZoneDetails In m_domainList
+               zoneListData.Add(zone.domainName, zone.DomainDetails)
+           Next
            ServerExportManager.m_objExportLog.AddToLog(2526, True, Nothing, m_DomainName, Nothing)
            Return zoneListData
        End Function
