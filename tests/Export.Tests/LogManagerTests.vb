@@ -5,7 +5,8 @@ Imports Xunit
 
 Public Class LogManagerTests
 
-    ' A copy of the built kit's database in a kit folder of its own, with LogMaster rows for the test.
+    ' A copy of the built kit's database (without the rows of earlier runs) in a kit folder of its own,
+    ' with LogMaster rows for the test.
     Private Shared Function NewLogDatabase() As String
         Dim toolPath As String = Path.Combine(Path.GetTempPath(), "minonex-log-" & Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(Path.Combine(toolPath, "Database"))
@@ -14,7 +15,7 @@ Public Class LogManagerTests
         File.Copy(Path.Combine(Kit.KitPath, "Database", "MigrationLog.mdb"), database)
         Using connection As New SqliteConnection("Data Source=" & database)
             connection.Open()
-            Using command As New SqliteCommand("INSERT INTO LogMaster VALUES (90001, 'Exporting site @domainname', 'SiteExportManager', 'ExportSite', 0, 1, 0), (90002, 'Export completed', 'ServerExportManager', 'Export', 0, 0, 0)", connection)
+            Using command As New SqliteCommand("DELETE FROM ExportLog; INSERT INTO LogMaster VALUES (90001, 'Exporting site @domainname', 'SiteExportManager', 'ExportSite', 0, 1, 0), (90002, 'Export completed', 'ServerExportManager', 'Export', 0, 0, 0)", connection)
                 command.ExecuteNonQuery()
             End Using
         End Using
