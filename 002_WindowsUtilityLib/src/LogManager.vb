@@ -12,11 +12,12 @@ Public Class LogManager
     ''''''''''''''''''''''''''''''''''''
     Public Enum StatusFor
         ''' <summary>
-        ''' AddToStatus stores this as its integer value, so Reseller is 0 and Site is 1.
-        ''' WriteToTextFile prints a true value as Site.
+        ''' AddToStatus and AddToStatusLog store this as its integer value, so Reseller is 0, Site
+        ''' is 1 and User is 2.
         ''' </summary>
         Reseller
         Site
+        User
     End Enum
 
     Private m_TableName As String
@@ -429,13 +430,8 @@ Public Class LogManager
                             strOutputText.Append("Failure" & ControlChars.Tab)
                         End If
                     ElseIf (drOutputText.GetName(i) = "ResellerOrSite") Then
-                        ' True means Site and false means Reseller, matching StatusFor and
-                        ' AddToStatusLog.
-                        If (drOutputText.GetValue(i) = "True") Then
-                            strOutputText.Append("Site" & ControlChars.Tab)
-                        ElseIf (drOutputText.GetValue(i) = "False") Then
-                            strOutputText.Append("Reseller" & ControlChars.Tab)
-                        End If
+                        ' The StatusFor number that AddToStatusLog stores, printed by name.
+                        strOutputText.Append(CType(drOutputText.GetValue(i), StatusFor).ToString() & ControlChars.Tab)
                     Else
                         strOutputText.Append(drOutputText.GetValue(i) & ControlChars.Tab)
                     End If

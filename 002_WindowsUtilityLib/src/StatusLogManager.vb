@@ -19,16 +19,11 @@ Public Class StatusLogManager
     ''''''''''''''''''''''''''''''''''''''''''''''''''''''
     'Purpose : It gives you list of the Resellers or Site
     ''''''''''''''''''''''''''''''''''''''''''''''''''''''
-    Public Function GetListOfResellersOrSites(ByVal bResellerOrSite As Boolean) As String()
+    Public Function GetListOfResellersOrSites(ByVal bResellerOrSite As StatusFor) As String()
         Dim dtrResellerList As OleDbDataReader = Nothing
         Dim strListOfResellers As String() = Nothing
         Dim strQuery As String = Nothing
-        If (bResellerOrSite = False) Then
-            ' Yes and No are Jet Boolean literals.
-            strQuery = "SELECT ResellerOrSiteName From Status Where ResellerOrSite = No"
-        Else
-            strQuery = "SELECT ResellerOrSiteName From Status Where ResellerOrSite = Yes"
-        End If
+        strQuery = "SELECT ResellerOrSiteName From Status Where ResellerOrSite = " & CInt(bResellerOrSite)
         Dim cmdGetListOfResellers As New OleDbCommand
         Dim lstList As String = ""
         Try    'Start: Get List of Resellers
@@ -64,7 +59,7 @@ Public Class StatusLogManager
     ''''''''''''''''''''''''''''''''''''''''''''''''''''''
     'Purpose: To add record in StatusLogManager
     ''''''''''''''''''''''''''''''''''''''''''''''''''''''
-    Public Sub AddToStatusLog(ByVal bResellerOrSite As Boolean, ByVal resellerOrSiteName As String, ByVal taskDesc As String, ByVal intStatus As Integer, _
+    Public Sub AddToStatusLog(ByVal bResellerOrSite As StatusFor, ByVal resellerOrSiteName As String, ByVal taskDesc As String, ByVal intStatus As Integer, _
                               Optional ByVal outputFileName As String = "")
         ' The reseller or site name and the task must not be Nothing, since Replace is called on
         ' them. Quotes are doubled so an apostrophe stays inside the value.
@@ -73,8 +68,8 @@ Public Class StatusLogManager
         Dim strInsertQuery As String
         Try
             strInsertQuery = "INSERT INTO Status (ResellerOrSite,ResellerOrSiteName, Task, Status,OutputFileName)"
-            ' 1 marks a site and 0 a reseller, the same as StatusFor.
-            strInsertQuery = strInsertQuery & "Values(" & IIf(bResellerOrSite, 1, 0).ToString & ", '"
+            ' The kind is stored as its StatusFor number: 0 reseller, 1 site, 2 user.
+            strInsertQuery = strInsertQuery & "Values(" & CInt(bResellerOrSite).ToString & ", '"
             strInsertQuery = strInsertQuery & resellerOrSiteName.Replace("'", "''") & "','"
             strInsertQuery = strInsertQuery & taskDesc.Replace("'", "''") & "',"
             ' Stored as a number. CheckIfSiteImportedInCurrentRun treats 3 as failure.

@@ -428,3 +428,21 @@ Public Class ImportBase
 #End Region
 
 End Class
+
+''' <summary>
+''' The kind of the Status row an appliance site writes (LogManager.StatusFor.Site), whether the
+''' site is imported (pass) or left out (error).
+''' </summary>
+Public Enum importresults
+    pass = LogManager.StatusFor.Site
+    [error] = LogManager.StatusFor.Site
+End Enum
+
+''' <summary>
+''' The Status of a row as ImportStatusHelper reads it back: informed is in progress (the command
+''' is in Import.bat), error is skipped.
+''' </summary>
+Public Enum ebaexceptiontype
+    informed = 2
+    [error] = 3
+End Enum

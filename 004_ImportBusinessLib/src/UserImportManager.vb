@@ -362,3 +362,19 @@ Public Class UserImportManager
         Return truncatedusername
     End Function
 End Class
+
+''' <summary>
+''' Task ids of the user import, with their LogMaster rows.
+''' </summary>
+Public Enum lc
+    S_UPDATESITEADMINTEMPLATE = 3244
+    TRUNCATEDUSERNAME_SUCCESS = 3246
+    TRUNCATEUSER_TO_MODIFIEDFILE = 3248
+End Enum
+
+''' <summary>
+''' The kind of the Status row a user writes (LogManager.StatusFor.User).
+''' </summary>
+Public Enum LogLevel
+    LogWarning = LogManager.StatusFor.User
+End Enum

@@ -34,10 +34,10 @@ Module FenvoMex
             ' The flag is compared upper-cased, so -f and -F both work; any other flag prints
             ' the syntax and exits.
             If args(0).ToUpper() = "-F" Then
-                objCLI = New ImportBusinessLib.ImportCLIHelper(args(1), ImportBusinessLib.ImportCLIHelper.PARAMETERTYPE.FILE)
+                objCLI = New ImportBusinessLib.ImportCLIHelper(args(1), ImportBusinessLib.ImportCLIHelper.PARAMETERTYPE.XMLFILE)
                 objCLI.Import()
             ElseIf args(0).ToUpper() = "-S" Then
-                objCLI = New ImportBusinessLib.ImportCLIHelper(args(1), ImportBusinessLib.ImportCLIHelper.PARAMETERTYPE.STRING)
+                objCLI = New ImportBusinessLib.ImportCLIHelper(args(1), ImportBusinessLib.ImportCLIHelper.PARAMETERTYPE.XMLSTRING)
                 objCLI.Import()
             Else
                 WriteCommandSyntaxToConsole()
