@@ -325,7 +325,7 @@ Public Class ImportBase
 
         For Each xmlFile In dirFiles
             xmlDoc.Load(xmlFile)
-            idxChar = xmlFile.LastIndexOf("\")
+            idxChar = xmlFile.LastIndexOfAny({"\"c, IO.Path.DirectorySeparatorChar})
             strFileName = xmlFile.Substring(idxChar)
             idxChar = strFileName.LastIndexOf(".")
             strFileName = strFileName.Substring(0, idxChar)
@@ -399,7 +399,7 @@ Public Class ImportBase
         LogFileName = GetLogFileName(domainName & "_" & UserName)
         FileManager.AppendToFile(Command, CommandFileFQName)
         If (StrComp(UserName, "userTemplate") <> 0) Then
-            ServerImportManager.m_objStatusLog.AddToStatusLog(importresults.pass, UserName + "@" + domainName, "Importing user " & UserName & " for site " & domainName, ebaexceptiontype.informed, LogFileName)
+            ServerImportManager.m_objStatusLog.AddToStatusLog(LogManager.StatusFor.User, UserName + "@" + domainName, "Importing user " & UserName & " for site " & domainName, ebaexceptiontype.informed, LogFileName)
         End If
     End Function
 

@@ -70,7 +70,8 @@ Public Class ResellerCollectionManager
         xmlDoc.Load(resellerXML_FQN)
         Dim nodelist As XmlNode
         nodelist = xmlDoc.SelectSingleNode("reseller/service/property[@quota='Number of Installations of urchin']")
-        xmlDoc.SelectSingleNode("reseller/service").RemoveChild(nodelist)
+        ' A second run finds the property already removed by the first.
+        If Not IsNothing(nodelist) Then xmlDoc.SelectSingleNode("reseller/service").RemoveChild(nodelist)
         xmlDoc.Save(resellerXML_FQN)
         xmlDoc = Nothing
     End Function

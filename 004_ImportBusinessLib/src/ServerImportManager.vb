@@ -154,7 +154,7 @@ Public Class ServerImportManager
     Private Function GetDomainNameFromSSLPath(ByVal sslCertPath As String) As String
 
         sslCertPath = sslCertPath.Replace("\Services\WebHosting_2.0.0\w3svc_2.0.0\wwwroot", "")
-        sslCertPath = sslCertPath.Substring(sslCertPath.LastIndexOf("\") + 1)
+        sslCertPath = sslCertPath.Substring(sslCertPath.LastIndexOfAny({"\"c, IO.Path.DirectorySeparatorChar}) + 1)
         sslCertPath = sslCertPath.Substring(0, sslCertPath.LastIndexOf(".pfx"))
         Return sslCertPath
     End Function
@@ -180,7 +180,7 @@ Public Class ServerImportManager
     End Function
 
     ''' <summary>
-    ''' This re-reads sslProperties.xml for every certificate. Each Domain node whose Name matches
+    ''' This re-reads SSLProperties.xml for every certificate. Each Domain node whose Name matches
     ''' is applied, so a later duplicate wins. If nothing matches, the site's SSL settings stay
     ''' unchanged. A missing child element or a non-numeric AccessFlags throws, which stops the
     ''' remaining certificates.
@@ -189,7 +189,7 @@ Public Class ServerImportManager
         Dim xmlDoc As New Xml.XmlDocument
         ' With no resolver, no external DTDs or entities are fetched while loading.
         xmlDoc.XmlResolver = Nothing
-        xmlDoc.Load(m_RootOfImportFolder & "\Command\sslProperties.xml")
+        xmlDoc.Load(m_RootOfImportFolder & "\Command\SSLProperties.xml")
 
         Dim xmlNodeList As Xml.XmlNodeList
         xmlNodeList = xmlDoc.SelectNodes("SSLData/Domain")
@@ -227,14 +227,14 @@ Public Class ServerImportManager
         ' Appended as the last line, so the service stops only after the script's own commands.
         ' PostImport.bat does not get it.
         strNetStopCmd = "Net Stop MinonexProvisionEngine"
-        FileManager.AppendToFile(strNetStopCmd, m_RootOfImportFolder & "\Command\reseller.bat")
-        FileManager.AppendToFile(strNetStopCmd, m_RootOfImportFolder & "\Command\import.bat")
+        FileManager.AppendToFile(strNetStopCmd, m_RootOfImportFolder & "\Command\Reseller.bat")
+        FileManager.AppendToFile(strNetStopCmd, m_RootOfImportFolder & "\Command\Import.bat")
         FileManager.AppendToFile(strNetStopCmd, m_RootOfImportFolder & COMMANDFILEADJUSTQUOTAFILE)
     End Sub
 
     Private Function DeleteCommandFiles()
-        FileManager.DeleteFile(m_RootOfImportFolder & "\Command\reseller.bat")
-        FileManager.DeleteFile(m_RootOfImportFolder & "\Command\import.bat")
+        FileManager.DeleteFile(m_RootOfImportFolder & "\Command\Reseller.bat")
+        FileManager.DeleteFile(m_RootOfImportFolder & "\Command\Import.bat")
         FileManager.DeleteFile(m_RootOfImportFolder & COMMANDFILEADJUSTQUOTAFILE)
     End Function
 
