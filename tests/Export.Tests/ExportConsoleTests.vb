@@ -29,11 +29,17 @@ Public Class ExportConsoleTests
         Next
     End Sub
 
-    ' Fresh temporary and target folders, and the workbook the user filled in the kit.
-    Private Shared Function Export(ByVal xml As String, Optional ByVal workbook As String = Nothing, Optional ByVal input As String = Nothing) As String
+    ' Fresh temporary and target folders, the workbook the user filled in the kit, and the
+    ' parameters as a string (-s) or a file (-f).
+    Private Shared Function Export(ByVal xml As String, Optional ByVal workbook As String = Nothing, Optional ByVal asFile As Boolean = False) As String
         ResetFolders()
         File.Copy(If(workbook, FilledWorkbook), Path.Combine(Kit.KitPath, "ExcelTemplates", "Minonex_Data.xls"), True)
-        Return Kit.RunConsole("MinonexPro36ExportCLI.exe", "-s """ & xml & """", input).Output
+        Dim arguments As String = "-s """ & xml & """"
+        If asFile Then
+            File.WriteAllText(Path.Combine(Scratch, "params.xml"), xml)
+            arguments = "-f """ & Path.Combine(Scratch, "params.xml") & """"
+        End If
+        Return Kit.RunConsole("MinonexPro36ExportCLI.exe", arguments).Output
     End Function
 
     Private Shared Function LoggedTasks() As String
@@ -55,7 +61,7 @@ Public Class ExportConsoleTests
 
     <Fact>
     Public Sub ServerExportMovesTheWholeApplianceToTheTarget()
-        Dim output As String = Export(Params("Server", target:=TargetFolder))
+        Dim output As String = Export(Params("Server", target:=TargetFolder), asFile:=True)
 
         Assert.Contains("Export36 folder moved to the target folder", output)
         Assert.False(Directory.Exists(Path.Combine(TempFolder, "Export36")))
