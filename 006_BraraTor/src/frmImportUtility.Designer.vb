@@ -225,7 +225,7 @@ Partial Class frmImportUtility
         Me.cmdTempFolderSelection.Font = New System.Drawing.Font("Tahoma", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.cmdTempFolderSelection.Location = New System.Drawing.Point(552, 32)
         Me.cmdTempFolderSelection.Name = "cmdTempFolderSelection"
-        Me.cmdTempFolderSelection.Size = New System.Drawing.Size(24, 20)
+        Me.cmdTempFolderSelection.Size = New System.Drawing.Size(24, 22)
         Me.cmdTempFolderSelection.TabIndex = 0
         Me.cmdTempFolderSelection.Text = "..."
         '
@@ -298,7 +298,7 @@ Partial Class frmImportUtility
         Me.cmdLogHistory.ForeColor = System.Drawing.Color.DarkBlue
         Me.cmdLogHistory.Location = New System.Drawing.Point(468, 16)
         Me.cmdLogHistory.Name = "cmdLogHistory"
-        Me.cmdLogHistory.Size = New System.Drawing.Size(80, 20)
+        Me.cmdLogHistory.Size = New System.Drawing.Size(80, 22)
         Me.cmdLogHistory.TabIndex = 3
         Me.cmdLogHistory.Text = "Log &History"
         '
@@ -310,7 +310,7 @@ Partial Class frmImportUtility
         Me.cmdStatusLog.ForeColor = System.Drawing.Color.DarkBlue
         Me.cmdStatusLog.Location = New System.Drawing.Point(378, 16)
         Me.cmdStatusLog.Name = "cmdStatusLog"
-        Me.cmdStatusLog.Size = New System.Drawing.Size(80, 20)
+        Me.cmdStatusLog.Size = New System.Drawing.Size(80, 22)
         Me.cmdStatusLog.TabIndex = 2
         Me.cmdStatusLog.Text = "&Status Log"
         '
@@ -332,7 +332,7 @@ Partial Class frmImportUtility
         Me.cmdCancel.ForeColor = System.Drawing.Color.DarkBlue
         Me.cmdCancel.Location = New System.Drawing.Point(558, 16)
         Me.cmdCancel.Name = "cmdCancel"
-        Me.cmdCancel.Size = New System.Drawing.Size(80, 20)
+        Me.cmdCancel.Size = New System.Drawing.Size(80, 22)
         Me.cmdCancel.TabIndex = 4
         Me.cmdCancel.Text = "&Close"
         '
@@ -344,7 +344,7 @@ Partial Class frmImportUtility
         Me.cmdImport.ForeColor = System.Drawing.Color.DarkBlue
         Me.cmdImport.Location = New System.Drawing.Point(288, 16)
         Me.cmdImport.Name = "cmdImport"
-        Me.cmdImport.Size = New System.Drawing.Size(80, 20)
+        Me.cmdImport.Size = New System.Drawing.Size(80, 22)
         Me.cmdImport.TabIndex = 0
         Me.cmdImport.Text = "&Import"
         '
@@ -396,12 +396,14 @@ Partial Class frmImportUtility
         Me.AutoScaleBaseSize = New System.Drawing.Size(5, 13)
         Me.BackColor = System.Drawing.Color.Gainsboro
         Me.ClientSize = New System.Drawing.Size(648, 423)
+        ' The border style before ControlBox: Mono keeps the window size, not the client size,
+        ' when the border style changes with ControlBox off.
+        Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedSingle
         Me.ControlBox = False
         Me.Controls.Add(Me.Panel3)
         Me.Controls.Add(Me.Panel2)
         Me.Controls.Add(Me.Panel1)
         Me.Controls.Add(Me.Panel5)
-        Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedSingle
         Me.MaximizeBox = False
         Me.Name = "frmImportUtility"
         Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen

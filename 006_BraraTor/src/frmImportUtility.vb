@@ -130,7 +130,7 @@ Public Class frmImportUtility
 
                 ' Each check throws a typed exception that is caught below and logged with its own
                 ' code. Folder and drive errors share code 3232.
-                Dim objInpChk As New ImportInputChecker(ImportInputChecker.IMPORTUTILITYTYPE._40_TO_40)
+                Dim objInpChk As New ImportInputChecker(ImportInputChecker.IMPORTUTILITYTYPE.UI)
 
                 objInpChk.CheckIfEPW40VersionPresent()
                 objInpChk.ValidateEPW40ImportSetUp()
@@ -271,7 +271,9 @@ Public Class frmImportUtility
             m_objImportLog.FlushLog()
             m_objStatusLog.FlushLog()
 
-            Dim objSIM As New ImportBusinessLib.ServerImportManager(folderPath, txtUserId.Text, txtPwd.Text)
+            ' The export writes MailUserFile.txt only when it was given a mail-user file.
+            Dim mailUserFile As String = IIf(FileManager.IsFilePresent(folderPath & "\MailUserFile.txt"), folderPath & "\MailUserFile.txt", "")
+            Dim objSIM As New ImportBusinessLib.ServerImportManager(folderPath, mailUserFile, txtUserId.Text, txtPwd.Text, applicationPath)
             objSIM.Import()
 
             'Generate Summary File

@@ -50,7 +50,7 @@ Public Class frmLogHistory
         Try
             Shell("Notepad """ & Me.m_FolderPath & "\" & Me.lvwLogFiles.SelectedItems(0).SubItems(1).Text & """", AppWinStyle.NormalFocus)
         Catch ex As System.IO.FileNotFoundException
-            MsgBox("File does not exists on " & Me.lblHeading.Text & "\" & Me.lvwLogFiles.SelectedItems(0).SubItems(1).Text, MsgBoxStyle.Critical + MsgBoxStyle.OKOnly, MODULE_NAME) 'v1.0.2342
+            MsgBox("File does not exists on " & Me.lblHeading.Text & "\" & Me.lvwLogFiles.SelectedItems(0).SubItems(1).Text, MsgBoxStyle.Critical Or MsgBoxStyle.OKOnly, MODULE_NAME) 'v1.0.2342
 
         End Try
     End Sub
