@@ -163,13 +163,9 @@ Public Class frmImportLog
                                 objListItem.SubItems.Add("Skipped")
                             End If
                         ElseIf .Tables(0).Columns(iColNumber).ColumnName = "ResellerOrSite" Then
-                            ' Only the exact text "False" means Reseller; anything else, including
-                            ' True, shows Site.
-                            If .Tables(0).Rows(iRowNumber).Item(iColNumber) = "False" Then
-                                objListItem.SubItems.Add("Reseller")
-                            Else
-                                objListItem.SubItems.Add("Site")
-                            End If
+                            ' The StatusFor number that AddToStatusLog stores, shown by name:
+                            ' Reseller, Site or User.
+                            objListItem.SubItems.Add(CType(.Tables(0).Rows(iRowNumber).Item(iColNumber), LogManager.StatusFor).ToString())
 
                         Else
                             If IsDBNull(.Tables(0).Rows(iRowNumber).Item(iColNumber)) = True Then

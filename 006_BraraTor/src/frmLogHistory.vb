@@ -36,7 +36,7 @@ Public Class frmLogHistory
             foundFile = log_files(i)
             ' Keeps only the file name; the Click handler rejoins it to m_FolderPath with a
             ' backslash.
-            LstItem.SubItems.Add((foundFile.Replace(m_FolderPath & "\", ""))) 'v1.0.2342
+            LstItem.SubItems.Add(System.IO.Path.GetFileName(foundFile)) 'v1.0.2342
 
         Next
     End Sub
