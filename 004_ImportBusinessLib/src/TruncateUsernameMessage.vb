@@ -33,21 +33,21 @@ Public Class TruncateUsernameMessage
     End Sub
     Private Sub ButtonYes_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonYes.Click
         UserInput = CType(BTNCLICK.Yes, Integer)
-        ' Dispose ends ShowDialog. UserInput is a plain field, so it can still be read from the
-        ' disposed form.
-        Me.Dispose()
+        ' Close ends ShowDialog. Under Mono only Close, not Dispose, enables again the forms that
+        ' ShowDialog disabled. UserInput is a plain field, read after ShowDialog returns.
+        Me.Close()
     End Sub
     Private Sub ButtonNo_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonNo.Click
         UserInput = CType(BTNCLICK.No, Integer)
-        Me.Dispose()
+        Me.Close()
     End Sub
     Private Sub ButtonYestoAll_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonYestoAll.Click
         UserInput = CType(BTNCLICK.YesToAll, Integer)
-        Me.Dispose()
+        Me.Close()
     End Sub
     Private Sub ButtonNotoAll_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonNotoAll.Click
         UserInput = CType(BTNCLICK.NoToAll, Integer)
-        Me.Dispose()
+        Me.Close()
     End Sub
 
     Protected Overrides ReadOnly Property CreateParams() As System.Windows.Forms.CreateParams

@@ -111,7 +111,7 @@ Public Class frmImportUtility
 
         ' Selecting either the parent folder or the Export36 folder itself gives the same path.
         ' For example, D:\Data becomes D:\Data\Export36, and D:\Data\Export36 stays unchanged.
-        If Not (folderPath.EndsWith("\Export36")) Then
+        If Not (folderPath.EndsWith("\Export36") OrElse folderPath.EndsWith(IO.Path.DirectorySeparatorChar & "Export36")) Then
             folderPath = folderPath & "\Export36"
         End If
 
