@@ -111,7 +111,7 @@ Public Class frmImportUtility
 
         ' Selecting either the parent folder or the Export36 folder itself gives the same path.
         ' For example, D:\Data becomes D:\Data\Export36, and D:\Data\Export36 stays unchanged.
-        If Not (folderPath.EndsWith("\Export36")) Then
+        If Not (folderPath.EndsWith("\Export36") OrElse folderPath.EndsWith(IO.Path.DirectorySeparatorChar & "Export36")) Then
             folderPath = folderPath & "\Export36"
         End If
 
@@ -130,7 +130,7 @@ Public Class frmImportUtility
 
                 ' Each check throws a typed exception that is caught below and logged with its own
                 ' code. Folder and drive errors share code 3232.
-                Dim objInpChk As New ImportInputChecker(ImportInputChecker.IMPORTUTILITYTYPE._40_TO_40)
+                Dim objInpChk As New ImportInputChecker(ImportInputChecker.IMPORTUTILITYTYPE.UI)
 
                 objInpChk.CheckIfEPW40VersionPresent()
                 objInpChk.ValidateEPW40ImportSetUp()
@@ -271,7 +271,9 @@ Public Class frmImportUtility
             m_objImportLog.FlushLog()
             m_objStatusLog.FlushLog()
 
-            Dim objSIM As New ImportBusinessLib.ServerImportManager(folderPath, txtUserId.Text, txtPwd.Text)
+            ' The export writes MailUserFile.txt only when it was given a mail-user file.
+            Dim mailUserFile As String = IIf(FileManager.IsFilePresent(folderPath & "\MailUserFile.txt"), folderPath & "\MailUserFile.txt", "")
+            Dim objSIM As New ImportBusinessLib.ServerImportManager(folderPath, mailUserFile, txtUserId.Text, txtPwd.Text, applicationPath)
             objSIM.Import()
 
             'Generate Summary File

@@ -36,7 +36,7 @@ Public Class frmLogHistory
             foundFile = log_files(i)
             ' Keeps only the file name; the Click handler rejoins it to m_FolderPath with a
             ' backslash.
-            LstItem.SubItems.Add((foundFile.Replace(m_FolderPath & "\", ""))) 'v1.0.2342
+            LstItem.SubItems.Add(System.IO.Path.GetFileName(foundFile)) 'v1.0.2342
 
         Next
     End Sub
@@ -50,7 +50,7 @@ Public Class frmLogHistory
         Try
             Shell("Notepad """ & Me.m_FolderPath & "\" & Me.lvwLogFiles.SelectedItems(0).SubItems(1).Text & """", AppWinStyle.NormalFocus)
         Catch ex As System.IO.FileNotFoundException
-            MsgBox("File does not exists on " & Me.lblHeading.Text & "\" & Me.lvwLogFiles.SelectedItems(0).SubItems(1).Text, MsgBoxStyle.Critical + MsgBoxStyle.OKOnly, MODULE_NAME) 'v1.0.2342
+            MsgBox("File does not exists on " & Me.lblHeading.Text & "\" & Me.lvwLogFiles.SelectedItems(0).SubItems(1).Text, MsgBoxStyle.Critical Or MsgBoxStyle.OKOnly, MODULE_NAME) 'v1.0.2342
 
         End Try
     End Sub
