@@ -87,7 +87,7 @@ Public Class frmExportUtility
             ServerExportManager.m_objExportLog.SetProgressLabel = Me.lblProgressMessage
             ServerExportManager.m_objExportLog.FlushLog()
             SetInputVariables()
-            Dim objInputChecker As New ExportBusinessLib.ExportInputChecker()
+            Dim objInputChecker As New ExportBusinessLib.ExportInputChecker(ExportBusinessLib.ExportInputChecker.EXPORTUTILITYTYPE.UI)
             Call objInputChecker.CheckIfEPW36VersionPresent()
             Call objInputChecker.ValidateEPW36SetUpBeforeExport()
             Call objInputChecker.ValidateFoldersPathInputsForExport(m_TempFolderName, m_TargetFolderName)
@@ -100,7 +100,7 @@ Public Class frmExportUtility
                 Dim bInvalidMailUserfile As Boolean = False
                 ' Full export validates against all users; Selective limits the check to the
                 ' sites chosen in the previous step.
-                If frmExportWizard.sExportType = ServerExportManager.EXPORTTYPE.Full Then
+                If frmExportWizard.sExportType = ServerExportManager.EXPORTTYPE.SERVER Then
                     bInvalidMailUserfile = objInputChecker.ValidateMailUserFile(txtMailuserFile.Text, arrInvalidUsers, Nothing)
                 Else
                     bInvalidMailUserfile = objInputChecker.ValidateMailUserFile(txtMailuserFile.Text, arrInvalidUsers, m_arrSelectedSiteData)
@@ -238,10 +238,10 @@ Public Class frmExportUtility
             ' own one in Finally as soon as this thread has been started.
             ServerExportManager.m_objExportLog = New WindowsUtilityLib.ExportLogManager(WindowsUtilityLib.Utility.GetToolPathForUI() & "\Database\MigrationLog.mdb", Me.lblProgressMessage)
             Dim objExport36Data As ExportBusinessLib.ServerExportManager
-            If frmExportWizard.sExportType = ServerExportManager.EXPORTTYPE.Full Then
-                objExport36Data = New ExportBusinessLib.ServerExportManager(txtMailuserFile.Text, ExportBusinessLib.ServerExportManager.EXPORTTYPE.Full, m_TempFolderName, m_applicationPath, m_TargetFolderName, Nothing)
+            If frmExportWizard.sExportType = ServerExportManager.EXPORTTYPE.SERVER Then
+                objExport36Data = New ExportBusinessLib.ServerExportManager(txtMailuserFile.Text, ExportBusinessLib.ServerExportManager.EXPORTTYPE.SERVER, m_TempFolderName, m_applicationPath, m_TargetFolderName, Nothing)
             Else
-                objExport36Data = New ExportBusinessLib.ServerExportManager(txtMailuserFile.Text, ExportBusinessLib.ServerExportManager.EXPORTTYPE.Selective, m_TempFolderName, m_applicationPath, m_TargetFolderName, m_arrSelectedSiteData)
+                objExport36Data = New ExportBusinessLib.ServerExportManager(txtMailuserFile.Text, ExportBusinessLib.ServerExportManager.EXPORTTYPE.SELECTED_SITES, m_TempFolderName, m_applicationPath, m_TargetFolderName, m_arrSelectedSiteData)
             End If
 
             Dim strbFolderExists As New System.Text.StringBuilder("")
@@ -334,7 +334,7 @@ Public Class frmExportUtility
         ' The previous step is shown modally, and this form closes only after that step is
         ' closed.
         Me.Hide()
-        If frmExportWizard.sExportType = ServerExportManager.EXPORTTYPE.Full Then
+        If frmExportWizard.sExportType = ServerExportManager.EXPORTTYPE.SERVER Then
             Dim objfrmExportUtilityWizard As New frmExportWizard()
             objfrmExportUtilityWizard.ShowDialog()
         Else

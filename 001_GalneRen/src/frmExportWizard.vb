@@ -41,7 +41,7 @@ Partial Public Class frmExportWizard
 
             ' The field is Shared, so the choice outlives this form and Load restores it on a
             ' later wizard in the same process.
-            sExportType = EXPORTTYPE.Selected
+            sExportType = EXPORTTYPE.SELECTED_SITES
 
             Dim objSelectionForm As Form = New frmSelection
 
@@ -49,7 +49,7 @@ Partial Public Class frmExportWizard
             ' for it; the Show call below returns at once.
             objSelectionForm.ShowDialog()
         Else
-            sExportType = EXPORTTYPE.All
+            sExportType = EXPORTTYPE.SERVER
 
             objExportUtilityForm = New frmExportUtility(Nothing)
             objExportUtilityForm.Show()
@@ -70,7 +70,7 @@ Partial Public Class frmExportWizard
                 "Minonex Pro for Windows Migration-Export Utility")
                 Application.Exit()
             End If
-            Dim objInputChecker As New ExportInputChecker(ExportInputChecker.EXPORTUTILITYTYPE.Export)
+            Dim objInputChecker As New ExportInputChecker(ExportInputChecker.EXPORTUTILITYTYPE.UI)
             'Validate the sitemover setup before enabling the the Export options selection.
             objInputChecker.CheckIfEPW36VersionPresent()
             objInputChecker.ValidateEPW36SetUpBeforeExport()
@@ -78,7 +78,7 @@ Partial Public Class frmExportWizard
             'Read the Pre-Selected option values. 
             'Default this is to Export All. 
             'Return the value which were selected by the user in the previous run.
-            If sExportType = ServerExportManager.EXPORTTYPE.All Then
+            If sExportType = ServerExportManager.EXPORTTYPE.SERVER Then
                 optExportAll.Checked = True
             Else
                 optExportSelectedSites.Checked = True

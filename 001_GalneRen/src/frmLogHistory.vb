@@ -23,7 +23,7 @@ Public Class frmLogHistory
         Dim filesDetails As String() = System.IO.Directory.GetFiles(m_folderPath, "*.txt")
         For i = 0 To filesDetails.Length - 1
             'Remove path of the folder from array/files.
-            filesDetails(i) = filesDetails(i).Replace(m_folderPath & "\", "")
+            filesDetails(i) = System.IO.Path.GetFileName(filesDetails(i))
         Next
 
         ' Names follow ExportLog_YYYYMMDD_HHMM.txt, so text order is time order; reversing puts

@@ -180,7 +180,7 @@ Public Class frmSelection
         FillInCheckedItems()
         Me.Hide()
         Dim objfrmExportWizard As New frmExportWizard
-        frmExportWizard.sExportType = ExportBusinessLib.ServerExportManager.EXPORTTYPE.SUBSCRIPTIDS
+        frmExportWizard.sExportType = ExportBusinessLib.ServerExportManager.EXPORTTYPE.SELECTED_SITES
         objfrmExportWizard.ShowDialog()
         Me.Close()
     End Sub

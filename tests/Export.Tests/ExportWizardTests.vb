@@ -1,0 +1,88 @@
+Imports System.IO
+Imports System.Windows.Forms
+Imports System.Xml
+Imports Mono.Data.Sqlite
+Imports Xunit
+
+Public Class ExportWizardTests
+
+    ' E4: a whole-server export started from GalneRen's wizard, through the forms' own handlers, on
+    ' the sample appliance. The forms find their kit from the running executable
+    ' (Utility.GetToolPathForUI), so this test runs itself (Main below) from a copy of the kit's bin
+    ' folder, as GalneRen.exe runs, with the appliance's filled workbook and a remembered temporary
+    ' folder in the copy.
+    <Fact>
+    Public Sub ExportAllFromTheWizard()
+        Dim appliance As String = Kit.UseAppliance("source36")
+        Dim scratch As String = Path.Combine(Path.GetDirectoryName(appliance), "gui-export")
+        Dim toolPath As String = Path.Combine(scratch, "kit")
+        Dim tempFolder As String = Path.Combine(scratch, "temp")
+        CopyFolder(Kit.KitPath, toolPath)
+        Directory.CreateDirectory(tempFolder)
+        File.Copy(GetType(ExportWizardTests).Assembly.Location, Path.Combine(toolPath, "bin", "Export.Tests.exe"))
+        File.Copy(Path.Combine(appliance, "Minonex_Data.xls"), Path.Combine(toolPath, "ExcelTemplates", "Minonex_Data.xls"), True)
+        Dim paths As New XmlDocument
+        paths.Load(Path.Combine(toolPath, "XMLTemplates", "MinonexPath.xml"))
+        paths.DocumentElement.SelectSingleNode("ExportPath/SourcePath").InnerText = tempFolder
+        paths.Save(Path.Combine(toolPath, "XMLTemplates", "MinonexPath.xml"))
+
+        Dim run = Kit.Run("mono", """" & Path.Combine(toolPath, "bin", "Export.Tests.exe") & """", Path.Combine(toolPath, "bin"))
+
+        Assert.Contains("Export completed. Please check the status in the Log File.", run.Output)
+        Dim export36 As String = Path.Combine(tempFolder, "Export36")
+        Assert.True(File.Exists(Path.Combine(export36, "Appliance", "Sites", "alpha.com", "info.xml")), run.Output)
+        Assert.True(File.Exists(Path.Combine(export36, "Resellers", "acme", "Sites", "gamma.org", "info.xml")), run.Output)
+        Assert.Single(Directory.GetFiles(Path.Combine(export36, "Password"), "Password*.txt"))
+        Using connection As New SqliteConnection("Data Source=" & Path.Combine(toolPath, "Database", "MigrationLog.mdb"))
+            connection.Open()
+            Dim last As Object = New SqliteCommand("SELECT Task FROM ExportLog ORDER BY AutoId DESC LIMIT 1", connection).ExecuteScalar()
+            Assert.Equal("Export completed", last)
+        End Using
+    End Sub
+
+    Private Shared Sub CopyFolder(ByVal source As String, ByVal target As String)
+        Directory.CreateDirectory(target)
+        For Each file As String In Directory.GetFiles(source)
+            IO.File.Copy(file, Path.Combine(target, Path.GetFileName(file)))
+        Next
+        For Each folder As String In Directory.GetDirectories(source)
+            CopyFolder(folder, Path.Combine(target, Path.GetFileName(folder)))
+        Next
+    End Sub
+
+    ' The GUI process of the test: opens the wizard, clicks Next with Export All chosen, clicks
+    ' Export on the export screen (its temporary folder comes from MinonexPath.xml), closes each
+    ' message box as a user presses OK, and clicks Close once the export has finished.
+    <STAThread()>
+    Public Shared Sub Main(ByVal args As String())
+        Dim wizard As New GalneRen.frmExportWizard
+        Dim exportForm As GalneRen.frmExportUtility = Nothing
+        Dim started As Date = Now
+        Dim ticker As New Timer With {.Interval = 200}
+        AddHandler wizard.Shown, Sub()
+                                     ticker.Start()
+                                     CType(wizard.Controls.Find("cmdNext", True)(0), Button).PerformClick()
+                                 End Sub
+        AddHandler ticker.Tick, Sub()
+                                    For Each box As Form In Application.OpenForms.Cast(Of Form)().Where(Function(f) f IsNot wizard AndAlso TypeOf f IsNot GalneRen.frmExportUtility).ToList()
+                                        box.BeginInvoke(New MethodInvoker(AddressOf box.Close))
+                                    Next
+                                    If exportForm Is Nothing Then
+                                        exportForm = Application.OpenForms.OfType(Of GalneRen.frmExportUtility)().FirstOrDefault()
+                                        If exportForm IsNot Nothing Then CType(exportForm.Controls.Find("cmdExport", True)(0), Button).PerformClick()
+                                        Return
+                                    End If
+                                    Dim progress As String = exportForm.Controls.Find("lblProgressMessage", True)(0).Text
+                                    If progress.StartsWith("Export completed") AndAlso exportForm.Controls.Find("cmdExport", True)(0).Enabled Then
+                                        Console.WriteLine(progress)
+                                        ticker.Stop()
+                                        CType(exportForm.Controls.Find("cmdCancel", True)(0), Button).PerformClick()
+                                    ElseIf progress.StartsWith("Export failed") OrElse Now > started.AddMinutes(2) Then
+                                        Console.WriteLine("Stopped at: " & progress)
+                                        End
+                                    End If
+                                End Sub
+        Application.Run(wizard)
+    End Sub
+
+End Class
