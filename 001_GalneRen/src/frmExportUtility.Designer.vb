@@ -204,7 +204,7 @@ Partial Class frmExportUtility
         Me.cmdSelectTargetFolder.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.cmdSelectTargetFolder.Location = New System.Drawing.Point(568, 120)
         Me.cmdSelectTargetFolder.Name = "cmdSelectTargetFolder"
-        Me.cmdSelectTargetFolder.Size = New System.Drawing.Size(24, 20)
+        Me.cmdSelectTargetFolder.Size = New System.Drawing.Size(24, 22)
         Me.cmdSelectTargetFolder.TabIndex = 2
         Me.cmdSelectTargetFolder.Text = "..."
         '
@@ -224,7 +224,7 @@ Partial Class frmExportUtility
         Me.cmdTempFolderSelection.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.cmdTempFolderSelection.Location = New System.Drawing.Point(568, 32)
         Me.cmdTempFolderSelection.Name = "cmdTempFolderSelection"
-        Me.cmdTempFolderSelection.Size = New System.Drawing.Size(24, 20)
+        Me.cmdTempFolderSelection.Size = New System.Drawing.Size(24, 22)
         Me.cmdTempFolderSelection.TabIndex = 0
         Me.cmdTempFolderSelection.Text = "..."
         '
@@ -295,7 +295,7 @@ Partial Class frmExportUtility
         Me.cmdHistory.ForeColor = System.Drawing.SystemColors.ActiveCaption
         Me.cmdHistory.Location = New System.Drawing.Point(473, 14)
         Me.cmdHistory.Name = "cmdHistory"
-        Me.cmdHistory.Size = New System.Drawing.Size(80, 20)
+        Me.cmdHistory.Size = New System.Drawing.Size(80, 22)
         Me.cmdHistory.TabIndex = 3
         Me.cmdHistory.Text = "Log &History"
         '
@@ -307,7 +307,7 @@ Partial Class frmExportUtility
         Me.cmdExportLog.ForeColor = System.Drawing.SystemColors.ActiveCaption
         Me.cmdExportLog.Location = New System.Drawing.Point(390, 14)
         Me.cmdExportLog.Name = "cmdExportLog"
-        Me.cmdExportLog.Size = New System.Drawing.Size(80, 20)
+        Me.cmdExportLog.Size = New System.Drawing.Size(80, 22)
         Me.cmdExportLog.TabIndex = 2
         Me.cmdExportLog.Text = "Export &Log"
         '
@@ -319,7 +319,7 @@ Partial Class frmExportUtility
         Me.cmdPrevious.ForeColor = System.Drawing.SystemColors.ActiveCaption
         Me.cmdPrevious.Location = New System.Drawing.Point(224, 14)
         Me.cmdPrevious.Name = "cmdPrevious"
-        Me.cmdPrevious.Size = New System.Drawing.Size(80, 20)
+        Me.cmdPrevious.Size = New System.Drawing.Size(80, 22)
         Me.cmdPrevious.TabIndex = 1
         Me.cmdPrevious.Text = "&Previous"
         '
@@ -342,7 +342,7 @@ Partial Class frmExportUtility
         Me.cmdCancel.ForeColor = System.Drawing.SystemColors.ActiveCaption
         Me.cmdCancel.Location = New System.Drawing.Point(556, 14)
         Me.cmdCancel.Name = "cmdCancel"
-        Me.cmdCancel.Size = New System.Drawing.Size(80, 20)
+        Me.cmdCancel.Size = New System.Drawing.Size(80, 22)
         Me.cmdCancel.TabIndex = 4
         Me.cmdCancel.Text = "&Close"
         '
@@ -354,7 +354,7 @@ Partial Class frmExportUtility
         Me.cmdExport.ForeColor = System.Drawing.SystemColors.ActiveCaption
         Me.cmdExport.Location = New System.Drawing.Point(307, 14)
         Me.cmdExport.Name = "cmdExport"
-        Me.cmdExport.Size = New System.Drawing.Size(80, 20)
+        Me.cmdExport.Size = New System.Drawing.Size(80, 22)
         Me.cmdExport.TabIndex = 0
         Me.cmdExport.Text = "&Export"
         '
@@ -413,7 +413,7 @@ Partial Class frmExportUtility
         Me.Button1.Font = New System.Drawing.Font("Tahoma", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.Button1.Location = New System.Drawing.Point(568, 208)
         Me.Button1.Name = "Button1"
-        Me.Button1.Size = New System.Drawing.Size(24, 20)
+        Me.Button1.Size = New System.Drawing.Size(24, 22)
         Me.Button1.TabIndex = 23
         Me.Button1.Text = "..."
         '
@@ -442,12 +442,14 @@ Partial Class frmExportUtility
         Me.AutoScaleBaseSize = New System.Drawing.Size(5, 13)
         Me.BackColor = System.Drawing.Color.Gainsboro
         Me.ClientSize = New System.Drawing.Size(642, 519)
+        ' The border style before ControlBox: Mono keeps the window size, not the client size,
+        ' when the border style changes with ControlBox off.
+        Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedSingle
         Me.ControlBox = False
         Me.Controls.Add(Me.Panel3)
         Me.Controls.Add(Me.Panel2)
         Me.Controls.Add(Me.Panel1)
         Me.Controls.Add(Me.Panel5)
-        Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedSingle
         Me.KeyPreview = True
         Me.MaximizeBox = False
         Me.Name = "frmExportUtility"

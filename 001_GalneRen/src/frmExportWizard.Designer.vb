@@ -196,7 +196,7 @@ Partial Public Class frmExportWizard
         Me.cmdCancel.ForeColor = System.Drawing.Color.DarkBlue
         Me.cmdCancel.Location = New System.Drawing.Point(552, 8)
         Me.cmdCancel.Name = "cmdCancel"
-        Me.cmdCancel.Size = New System.Drawing.Size(80, 20)
+        Me.cmdCancel.Size = New System.Drawing.Size(80, 22)
         Me.cmdCancel.TabIndex = 1
         Me.cmdCancel.Text = "&Close"
         '
@@ -208,7 +208,7 @@ Partial Public Class frmExportWizard
         Me.cmdNext.ForeColor = System.Drawing.Color.DarkBlue
         Me.cmdNext.Location = New System.Drawing.Point(464, 8)
         Me.cmdNext.Name = "cmdNext"
-        Me.cmdNext.Size = New System.Drawing.Size(80, 20)
+        Me.cmdNext.Size = New System.Drawing.Size(80, 22)
         Me.cmdNext.TabIndex = 0
         Me.cmdNext.Text = "&Next"
         '
@@ -218,11 +218,13 @@ Partial Public Class frmExportWizard
         Me.BackColor = System.Drawing.Color.Gainsboro
         Me.CancelButton = Me.cmdCancel
         Me.ClientSize = New System.Drawing.Size(648, 423)
+        ' The border style before ControlBox: Mono keeps the window size, not the client size,
+        ' when the border style changes with ControlBox off.
+        Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedSingle
         Me.ControlBox = False
         Me.Controls.Add(Me.Panel3)
         Me.Controls.Add(Me.Panel2)
         Me.Controls.Add(Me.Panel1)
-        Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedSingle
         Me.KeyPreview = True
         Me.MaximizeBox = False
         Me.Name = "frmExportWizard"

@@ -158,7 +158,7 @@ Partial Class frmSelection
         Me.cmdSelectAll.Font = New System.Drawing.Font("Tahoma", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.cmdSelectAll.Location = New System.Drawing.Point(16, 24)
         Me.cmdSelectAll.Name = "cmdSelectAll"
-        Me.cmdSelectAll.Size = New System.Drawing.Size(120, 20)
+        Me.cmdSelectAll.Size = New System.Drawing.Size(120, 22)
         Me.cmdSelectAll.TabIndex = 0
         Me.cmdSelectAll.Text = "&Select All"
         '
@@ -169,7 +169,7 @@ Partial Class frmSelection
         Me.cmdDeSelectAll.Font = New System.Drawing.Font("Tahoma", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.cmdDeSelectAll.Location = New System.Drawing.Point(16, 56)
         Me.cmdDeSelectAll.Name = "cmdDeSelectAll"
-        Me.cmdDeSelectAll.Size = New System.Drawing.Size(120, 20)
+        Me.cmdDeSelectAll.Size = New System.Drawing.Size(120, 22)
         Me.cmdDeSelectAll.TabIndex = 1
         Me.cmdDeSelectAll.Text = "&DeSelect All"
         '
@@ -180,7 +180,7 @@ Partial Class frmSelection
         Me.cmdSelectAllOnPage.Font = New System.Drawing.Font("Tahoma", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.cmdSelectAllOnPage.Location = New System.Drawing.Point(16, 88)
         Me.cmdSelectAllOnPage.Name = "cmdSelectAllOnPage"
-        Me.cmdSelectAllOnPage.Size = New System.Drawing.Size(120, 20)
+        Me.cmdSelectAllOnPage.Size = New System.Drawing.Size(120, 22)
         Me.cmdSelectAllOnPage.TabIndex = 2
         Me.cmdSelectAllOnPage.Text = "Select &All On A Page"
         Me.cmdSelectAllOnPage.TextAlign = System.Drawing.ContentAlignment.MiddleRight
@@ -296,7 +296,7 @@ Partial Class frmSelection
         Me.cmdPrevious.ForeColor = System.Drawing.Color.DarkBlue
         Me.cmdPrevious.Location = New System.Drawing.Point(376, 8)
         Me.cmdPrevious.Name = "cmdPrevious"
-        Me.cmdPrevious.Size = New System.Drawing.Size(80, 20)
+        Me.cmdPrevious.Size = New System.Drawing.Size(80, 22)
         Me.cmdPrevious.TabIndex = 1
         Me.cmdPrevious.Text = "&Previous"
         '
@@ -309,7 +309,7 @@ Partial Class frmSelection
         Me.cmdCancel.ForeColor = System.Drawing.Color.DarkBlue
         Me.cmdCancel.Location = New System.Drawing.Point(552, 8)
         Me.cmdCancel.Name = "cmdCancel"
-        Me.cmdCancel.Size = New System.Drawing.Size(80, 20)
+        Me.cmdCancel.Size = New System.Drawing.Size(80, 22)
         Me.cmdCancel.TabIndex = 2
         Me.cmdCancel.Text = "&Close"
         '
@@ -321,7 +321,7 @@ Partial Class frmSelection
         Me.cmdNext.ForeColor = System.Drawing.Color.DarkBlue
         Me.cmdNext.Location = New System.Drawing.Point(464, 8)
         Me.cmdNext.Name = "cmdNext"
-        Me.cmdNext.Size = New System.Drawing.Size(80, 20)
+        Me.cmdNext.Size = New System.Drawing.Size(80, 22)
         Me.cmdNext.TabIndex = 0
         Me.cmdNext.Text = "&Next"
         '
@@ -359,11 +359,13 @@ Partial Class frmSelection
         Me.AutoScaleBaseSize = New System.Drawing.Size(5, 13)
         Me.BackColor = System.Drawing.Color.Gainsboro
         Me.ClientSize = New System.Drawing.Size(656, 437)
+        ' The border style before ControlBox: Mono keeps the window size, not the client size,
+        ' when the border style changes with ControlBox off.
+        Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedSingle
         Me.ControlBox = False
         Me.Controls.Add(Me.Panel1)
         Me.Controls.Add(Me.Panel3)
         Me.Controls.Add(Me.Panel2)
-        Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedSingle
         Me.KeyPreview = True
         Me.MaximizeBox = False
         Me.Name = "frmSelection"
