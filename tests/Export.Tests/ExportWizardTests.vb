@@ -17,7 +17,7 @@ Public Class ExportWizardTests
         Dim scratch As String = Path.Combine(Path.GetDirectoryName(appliance), "gui-export")
         Dim toolPath As String = Path.Combine(scratch, "kit")
         Dim tempFolder As String = Path.Combine(scratch, "temp")
-        CopyFolder(Kit.KitPath, toolPath)
+        Kit.CopyFolder(Kit.KitPath, toolPath)
         Directory.CreateDirectory(tempFolder)
         File.Copy(GetType(ExportWizardTests).Assembly.Location, Path.Combine(toolPath, "bin", "Export.Tests.exe"))
         File.Copy(Path.Combine(appliance, "Minonex_Data.xls"), Path.Combine(toolPath, "ExcelTemplates", "Minonex_Data.xls"), True)
@@ -38,16 +38,6 @@ Public Class ExportWizardTests
             Dim last As Object = New SqliteCommand("SELECT Task FROM ExportLog ORDER BY AutoId DESC LIMIT 1", connection).ExecuteScalar()
             Assert.Equal("Export completed", last)
         End Using
-    End Sub
-
-    Private Shared Sub CopyFolder(ByVal source As String, ByVal target As String)
-        Directory.CreateDirectory(target)
-        For Each file As String In Directory.GetFiles(source)
-            IO.File.Copy(file, Path.Combine(target, Path.GetFileName(file)))
-        Next
-        For Each folder As String In Directory.GetDirectories(source)
-            CopyFolder(folder, Path.Combine(target, Path.GetFileName(folder)))
-        Next
     End Sub
 
     ' The GUI process of the test: opens the wizard, clicks Next with Export All chosen, clicks

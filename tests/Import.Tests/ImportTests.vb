@@ -16,12 +16,7 @@ Public Class ImportTests
     ' A copy of the fixture in a folder of its own; returns the folder that holds Export36.
     Private Shared Function CopyFixture() As String
         Dim folder As String = Path.Combine(Path.GetTempPath(), "minonex-import-" & Guid.NewGuid().ToString("N"))
-        Dim fixture As String = Path.Combine(Kit.RepoRoot, "tests", "Import.Tests", "Export36")
-        For Each source As String In Directory.GetFiles(fixture, "*", SearchOption.AllDirectories)
-            Dim target As String = Path.Combine(folder, "Export36", source.Substring(fixture.Length + 1))
-            Directory.CreateDirectory(Path.GetDirectoryName(target))
-            File.Copy(source, target)
-        Next
+        Kit.CopyFolder(Path.Combine(Kit.RepoRoot, "tests", "Import.Tests", "Export36"), Path.Combine(folder, "Export36"))
         Return folder
     End Function
 

@@ -12,9 +12,9 @@ Public Class MainFormImportTests
     Public Sub ImportFromTheMainForm()
         Dim scratch As String = Path.Combine(Path.GetDirectoryName(Kit.UseAppliance("target102")), "gui")
         Dim toolPath As String = Path.Combine(scratch, "kit")
-        CopyFolder(Kit.KitPath, toolPath)
+        Kit.CopyFolder(Kit.KitPath, toolPath)
         File.Copy(GetType(MainFormImportTests).Assembly.Location, Path.Combine(toolPath, "bin", "Import.Tests.exe"))
-        CopyFolder(Path.Combine(Kit.RepoRoot, "tests", "Import.Tests", "Export36"), Path.Combine(scratch, "Export36"))
+        Kit.CopyFolder(Path.Combine(Kit.RepoRoot, "tests", "Import.Tests", "Export36"), Path.Combine(scratch, "Export36"))
 
         Dim run = Kit.Run("mono", """" & Path.Combine(toolPath, "bin", "Import.Tests.exe") & """ """ & scratch & """ Target-102", Path.Combine(toolPath, "bin"))
 
@@ -30,16 +30,6 @@ Public Class MainFormImportTests
             End Using
         End Using
         Assert.Equal({"0 acme.example", "1 alpha.com", "1 gamma.org", "2 info@alpha", "2 sales@alpha"}, rows)
-    End Sub
-
-    Private Shared Sub CopyFolder(ByVal source As String, ByVal target As String)
-        Directory.CreateDirectory(target)
-        For Each file As String In Directory.GetFiles(source)
-            IO.File.Copy(file, Path.Combine(target, Path.GetFileName(file)))
-        Next
-        For Each folder As String In Directory.GetDirectories(source)
-            CopyFolder(folder, Path.Combine(target, Path.GetFileName(folder)))
-        Next
     End Sub
 
     ' The GUI process of the test: opens the main form, fills in the import folder (args(0)) and

@@ -32,6 +32,16 @@ Public Module Kit
         Return scratch
     End Function
 
+    Public Sub CopyFolder(ByVal source As String, ByVal target As String)
+        Directory.CreateDirectory(target)
+        For Each file As String In Directory.GetFiles(source)
+            IO.File.Copy(file, Path.Combine(target, Path.GetFileName(file)))
+        Next
+        For Each folder As String In Directory.GetDirectories(source)
+            CopyFolder(folder, Path.Combine(target, Path.GetFileName(folder)))
+        Next
+    End Sub
+
     Public Function Run(ByVal fileName As String, ByVal arguments As String, ByVal workingFolder As String, Optional ByVal input As String = Nothing) As (ExitCode As Integer, Output As String)
         Dim start As New ProcessStartInfo(fileName, arguments) With {
             .WorkingDirectory = workingFolder, .UseShellExecute = False,
