@@ -120,9 +120,7 @@ Public Class ImportCLIHelper
             ServerImportManager.m_objStatusLog = New StatusLogManager(Utility.GetToolPathForCLI + "\Database\MigrationLog.mdb", Nothing)
             ServerImportManager.m_objStatusLog.FlushLog()
 
-            ' The export writes MailUserFile.txt only when it was given a mail-user file.
-            Dim mailUserFile As String = IIf(FileManager.IsFilePresent(m_ImportFolderPath + "\MailUserFile.txt"), m_ImportFolderPath + "\MailUserFile.txt", "")
-            Dim objDataImportManager As New ServerImportManager(m_ImportFolderPath, mailUserFile, m_ApplianceUserId, m_AppliancePassword, m_ToolPath)
+            Dim objDataImportManager As New ServerImportManager(m_ImportFolderPath, m_ImportFolderPath + "\MailUserFile.txt", m_ApplianceUserId, m_AppliancePassword, m_ToolPath)
             objDataImportManager.Import()
 
             Console.WriteLine("Import completed. Please check the status in Log files.")

@@ -24,7 +24,8 @@ Public Class ServerImportManager
     Public Sub New(ByVal RootOfImportFolder As String, ByVal MailuserFile As String, ByVal applianceUserId As String, ByVal applianceUserPwd As String, ByVal toolpath As String)
         m_RootOfImportFolder = RootOfImportFolder
 
-        m_MailUserFile = MailuserFile
+        ' The export writes MailUserFile.txt only when it was given a mail-user file.
+        If FileManager.IsFilePresent(MailuserFile) Then m_MailUserFile = MailuserFile
         m_applianceUserId = applianceUserId
         m_appliancePwd = applianceUserPwd
         m_toolpath = toolpath

@@ -271,9 +271,7 @@ Public Class frmImportUtility
             m_objImportLog.FlushLog()
             m_objStatusLog.FlushLog()
 
-            ' The export writes MailUserFile.txt only when it was given a mail-user file.
-            Dim mailUserFile As String = IIf(FileManager.IsFilePresent(folderPath & "\MailUserFile.txt"), folderPath & "\MailUserFile.txt", "")
-            Dim objSIM As New ImportBusinessLib.ServerImportManager(folderPath, mailUserFile, txtUserId.Text, txtPwd.Text, applicationPath)
+            Dim objSIM As New ImportBusinessLib.ServerImportManager(folderPath, folderPath & "\MailUserFile.txt", txtUserId.Text, txtPwd.Text, applicationPath)
             objSIM.Import()
 
             'Generate Summary File
