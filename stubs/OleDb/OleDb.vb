@@ -9,7 +9,6 @@ Imports Mono.Data.Sqlite
 Namespace Global.System.Data.OleDb
 
     Public Class OleDbConnection
-        Implements IDisposable
 
         Private m_state As ConnectionState = ConnectionState.Closed
         Friend m_sqlite As SqliteConnection
@@ -48,10 +47,6 @@ Namespace Global.System.Data.OleDb
             m_sqlite = Nothing
             m_workbook = Nothing
             m_state = ConnectionState.Closed
-        End Sub
-
-        Public Sub Dispose() Implements IDisposable.Dispose
-            Close()
         End Sub
 
         Private Shared Function ReadWorkbook(ByVal fileName As String) As DataSet
