@@ -160,7 +160,7 @@ Public Class ImportCLIHelper
         If (m_ImportFolderPath.EndsWith("\")) Then
             m_ImportFolderPath = FolderManager.RemoveSlashAtFolderPathEnd(m_ImportFolderPath)
         End If
-        If Not m_ImportFolderPath.EndsWith("\Export36") Then
+        If Not (m_ImportFolderPath.EndsWith("\Export36") OrElse m_ImportFolderPath.EndsWith(IO.Path.DirectorySeparatorChar & "Export36")) Then
             m_ImportFolderPath = m_ImportFolderPath + "\Export36"
         End If
 

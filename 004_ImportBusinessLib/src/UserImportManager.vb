@@ -319,8 +319,9 @@ Public Class UserImportManager
             updatedtemplateForuser = UpdateUsertemplateAndSave(UserName, Passwd, m_Shortname, CType((m_toolpath + "\XMLTemplates" + "\AddUser.xml"), String), m_RootOfImportFolder + "\" + m_Parent + "\Sites\" + m_DomainName + "\")
         End If
 
-        ' The command name is domain_user, for example "a.com_jo".
-        Uname = GetCommandForImportUserOrTemplate("user", updatedtemplateForuser, m_DomainName & "_" & UserName, m_Siteadmin, m_SiteadminPassword)
+        ' The command name is shortname_user, for example "a_jo", the output file that the user's
+        ' Status row names.
+        Uname = GetCommandForImportUserOrTemplate("user", updatedtemplateForuser, m_Shortname & "_" & UserName, m_Siteadmin, m_SiteadminPassword)
         If Istruncate = True Then
             AppendToUserImportCommandBatchFile(Uname, m_CommandFilePathPostMigration, m_Shortname, UserName)
         Else

@@ -351,7 +351,7 @@ INSERT INTO LogMaster (taskId, Task, ClassName, FunctionName, IsResellerNameRequ
 (2766, 'Temporary and target folders compared', 'ServerExportManager', 'IsExportTempandTargetFolderSame', 0, 0, 0),
 (2768, 'Checking for Export36 in the target folder', 'ServerExportManager', 'IsExport36FolderPresentInTargetFolder', 0, 0, 0),
 (2769, 'No Export36 in the target folder', 'ServerExportManager', 'IsExport36FolderPresentInTargetFolder', 0, 0, 0),
-(2770, 'Checking for Export36 in the temporary folder', 'ServerExportManager', 'IsExport36FolderPresentInTargetFolder', 0, 0, 0),
+(2770, 'Checking for an existing Export36 folder', 'ServerExportManager', 'IsExport36FolderPresentInTargetFolder', 0, 0, 0),
 (2772, 'Export36 check in the temporary folder completed', 'ServerExportManager', 'IsExport36FolderPresentInTempFolder', 0, 0, 0),
 (2774, 'Deleting the existing Export36 folders', 'ServerExportManager', 'DeleteExport36Folder', 0, 0, 0),
 (2776, 'Existing Export36 folders deleted', 'ServerExportManager', 'DeleteExport36Folder', 0, 0, 0),

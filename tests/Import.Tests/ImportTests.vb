@@ -24,14 +24,14 @@ Public Class ImportTests
         Return Kit.RunConsole("FenvoMex.exe", "-s ""<EPWImport><FolderPath>" & folder & "</FolderPath>" & ADMIN & "<AppliancePassword>" & password & "</AppliancePassword></EPWImport>""").Output
     End Function
 
-    ' Kind, name and status of each Status row, as "0 acme.example 2".
-    Private Shared Function StatusRows() As String()
+    ' The columns of each Status row, by default kind, name and status, as "0 acme.example 2".
+    Private Shared Function StatusRows(Optional ByVal columns As String = "ResellerOrSite, ResellerOrSiteName, Status") As String()
         Using connection As New SqliteConnection("Data Source=" & Path.Combine(Kit.KitPath, "Database", "MigrationLog.mdb"))
             connection.Open()
             Dim rows As New List(Of String)
-            Using reader As SqliteDataReader = New SqliteCommand("SELECT ResellerOrSite, ResellerOrSiteName, Status FROM Status ORDER BY AutoId", connection).ExecuteReader()
+            Using reader As SqliteDataReader = New SqliteCommand("SELECT " & columns & " FROM Status ORDER BY AutoId", connection).ExecuteReader()
                 While reader.Read()
-                    rows.Add(reader.GetInt32(0) & " " & reader.GetString(1) & " " & reader.GetInt32(2))
+                    rows.Add(String.Join(" ", Enumerable.Range(0, reader.FieldCount).Select(Function(i) reader.GetValue(i))))
                 End While
             End Using
             Return rows.ToArray()
@@ -109,6 +109,9 @@ Public Class ImportTests
 
         ' Nothing ran the command files, so nothing is on the appliance yet.
         Assert.Equal({"1 alpha.com 0", "2 sales@alpha 0", "2 info@alpha 0", "0 acme.example 0", "1 gamma.org 0"}.OrderBy(Function(r) r), StatusRows().OrderBy(Function(r) r))
+        ' Each user's row names the file that the user's AddObj line writes.
+        Dim userOutputs As IEnumerable(Of String) = importBat.Where(Function(line) line.Contains("AddObj.exe"" -t user -f")).Select(Function(line) line.Substring(line.LastIndexOf(" > ") + 3).Trim(""""c))
+        Assert.Equal(userOutputs.Select(Function(f) "2 " & f).OrderBy(Function(r) r), StatusRows("ResellerOrSite, OutputFileName").Where(Function(r) r.StartsWith("2 ")).OrderBy(Function(r) r))
         Dim logHistory As String = Directory.GetFiles(Path.Combine(Kit.KitPath, "Log History"), "ImportLog_*.txt").OrderBy(Function(f) File.GetLastWriteTime(f)).Last()
         Assert.Contains("Sites of reseller acme prepared", File.ReadAllText(logHistory))
     End Sub
@@ -123,7 +126,8 @@ Public Class ImportTests
             Registry.LocalMachine.CreateSubKey("SOFTWARE\Minonex\WEBppliance\" & key).Close()
         Next
         Try
-            Dim output As String = Import(folder)
+            ' The parameter XML may name Export36 itself.
+            Dim output As String = Import(Path.Combine(folder, "Export36"))
             Assert.Contains("Import completed.", output)
             Assert.False(File.Exists(Path.Combine(folder, "Export36", "Command", "Reseller.bat")))
             Assert.False(File.Exists(Path.Combine(folder, "Export36", "Command", "AdjustReseller.bat")))
