@@ -6,6 +6,10 @@ Imports ImportBusinessLib
 Imports WindowsUtilityLib
 Imports Xunit
 
+' The console runs and the main form share the kit's database and this process's appliance
+' environment: one test at a time.
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
 ' The import console on the small Export36 of this folder (alpha.com of the appliance administrator
 ' with two mail users, SSL and FrontPage; gamma.org of reseller acme), run from <kit>/bin.
 Public Class ImportTests
