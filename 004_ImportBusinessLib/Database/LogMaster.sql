@@ -118,4 +118,5 @@ INSERT INTO LogMaster (taskId, Task, ClassName, FunctionName, IsResellerNameRequ
 (4322, 'Import step failed', 'ServerImportManager', 'Import', 0, 0, 1),
 (4323, 'Importing the resellers failed', 'ResellerCollectionManager', 'ImportResellers', 0, 0, 1),
 (4339, 'Import failed', 'ImportCLIHelper', 'Import', 0, 0, 0),
-(4348, 'Importing the appliance sites failed at site @domainname', 'ApplianceImportManager', 'UpdateAllSiteDataAndGenerateCommands', 0, 1, 1);
+(4348, 'Importing the appliance sites failed at site @domainname', 'ApplianceImportManager', 'UpdateAllSiteDataAndGenerateCommands', 0, 1, 1),
+(4350, 'Importing the mail users of site @domainname failed', 'UserImportManager', 'Importusers', 0, 1, 1);

@@ -31,6 +31,7 @@ Public Class ApplianceImportManager
             obj = GetObject("WinNT://" & System.Environment.MachineName & "/" & UserId & ",user")
             obj.changepassword(P_pwd, P_pwd)
             obj.setinfo()
+            Return True
 
         Catch excUnAuthorized As System.Runtime.InteropServices.COMException
             If excUnAuthorized.ErrorCode = -2147024810 Then
@@ -46,7 +47,8 @@ Public Class ApplianceImportManager
             obj = Nothing
         End Try
 
-        Return True
+        ' Only a sign-in that went through counts; any other error refuses the credentials too.
+        Return False
     End Function
 
     Public Sub New(ByVal RootOfImportFolder As String, ByVal mailuserfile As String, _
@@ -343,7 +345,7 @@ Public Class ImportBase
         ServerImportManager.m_objImportLog.AddToLog(3016, True)
 
         command = New System.Text.StringBuilder("")
-        command.Append("Call " & QuoteForBatch(EPW40DataReader.GetEPW40CLIPath() & "\ImportObj.exe") & " -t org -f " & QuoteForBatch(SiteMigrationXML_FQName) & " -u " & m_siteOwner_userID & " -p " & m_siteOwner_password)
+        command.Append("Call " & QuoteForBatch(EPW40DataReader.GetEPW40CLIPath() & "\ImportObj.exe") & " -t org -f " & QuoteForBatch(SiteMigrationXML_FQName) & " -u " & QuoteForBatch(m_siteOwner_userID) & " -p " & QuoteForBatch(m_siteOwner_password))
         LogFileName = GetLogFileName(DomainName)
         command.Append(" > " & QuoteForBatch(LogFileName))
         ServerImportManager.m_objImportLog.AddToLog(3018, True)
@@ -354,7 +356,7 @@ Public Class ImportBase
         Dim LogFileName As String
         Dim command As New System.Text.StringBuilder("")
 
-        command.Append("Call " & QuoteForBatch(EPW40DataReader.GetEPW40CLIPath() & "\AddObj.exe") & " -t " & Arg & " -f " & QuoteForBatch(UserMigrationXML) & " -u " & Siteadmin & " -p " & siteAdminPwd)
+        command.Append("Call " & QuoteForBatch(EPW40DataReader.GetEPW40CLIPath() & "\AddObj.exe") & " -t " & Arg & " -f " & QuoteForBatch(UserMigrationXML) & " -u " & QuoteForBatch(Siteadmin) & " -p " & QuoteForBatch(siteAdminPwd))
         LogFileName = GetLogFileName(DomainName)
         command.Append(" > " & QuoteForBatch(LogFileName))
         Return command.ToString
@@ -370,7 +372,7 @@ Public Class ImportBase
         End If
     End Sub
 
-    Private Shared Function QuoteForBatch(ByVal value As String) As String
+    Friend Shared Function QuoteForBatch(ByVal value As String) As String
         Dim text As String = If(value, String.Empty)
         text = text.Replace(vbCr, String.Empty).Replace(vbLf, String.Empty)
         text = text.Replace("%", "%%").Replace("""", """""")
@@ -412,7 +414,7 @@ Public Class ImportBase
             Dim strLogoTool As String = logoToolPath & "\bin\ImportLogo.exe"
 
             If FileManager.IsFilePresent(strLogoTool) Then
-                command = "Call " + QuoteForBatch(strLogoTool) + " -u " + m_siteOwner_userID + " -f " + QuoteForBatch(logoFile_FQN)
+                command = "Call " + QuoteForBatch(strLogoTool) + " -u " + QuoteForBatch(m_siteOwner_userID) + " -f " + QuoteForBatch(logoFile_FQN)
                 If m_SiteOwnerName = "@ApplianceAdmin@" Then
                     LogFileName = "APPLIANCE_LOGO.txt"
                 Else

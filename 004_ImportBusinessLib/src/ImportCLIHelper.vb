@@ -102,6 +102,7 @@ Public Class ImportCLIHelper
                     m_xmlDoc.Load(argument)
                 Else
                     Console.WriteLine(argument + " File is not present")
+                    Throw New CLIExceptions.InvalidXMLStructureException("Error Loading XML. Please check the XML")
                 End If
             ElseIf (parameterType = PARAMETERTYPE.XMLSTRING) Then
                 m_xmlDoc.LoadXml(argument)

@@ -35,7 +35,7 @@ Public Class ResellerCollectionManager
                 Me.AppendAdjustQuotaForResellerCommandsToBatchFile(ResellerList)
                 If FileManager.IsFilePresent(m_RootOfImportFolder & COMMANDFILENAMERELATIVEPATH) Then
                     ServerImportManager.m_objImportLog.SetProgressLabelTextForCmdExecution = LogManager.m_batchFileText
-                    Shell(m_RootOfImportFolder & COMMANDFILENAMERELATIVEPATH, AppWinStyle.Hide, True)
+                    Shell("""" & m_RootOfImportFolder & COMMANDFILENAMERELATIVEPATH & """", AppWinStyle.Hide, True)
                     ServerImportManager.m_objImportLog.SetProgressLabelTextForCmdExecution = LogManager.m_batchFileCompletedText
 
 
@@ -44,7 +44,7 @@ Public Class ResellerCollectionManager
                 ServerImportManager.m_objImportLog.AddToLog(3062, True, Nothing, Nothing, Nothing)
             End If
         Catch ex As Exception
-            ServerImportManager.m_objImportLog.AddToLog(4323, False, m_RootOfImportFolder & COMMANDFILENAMERELATIVEPATH, Nothing, Nothing)
+            ServerImportManager.m_objImportLog.AddToLog(4323, False, ex.StackTrace, Nothing, Nothing)
         End Try
     End Function
 
@@ -207,8 +207,8 @@ Public Class ResellerCollectionManager
 
         EPW40_CLICMD_FQN = EPW40DataReader.GetEPW40CLIPath & "\" & "addobj.exe"
 
-        CommandForAddingReseller.Append("Call " & """" & EPW40_CLICMD_FQN & """" & " -t reseller -f " & """" & ResellerMigrationXML_FQName & """" & _
-                                        " -u " & UserId & " -p " & Password & " > " & """" & m_RootOfImportFolder & ImportLogFolderRelativePath & "\" & "AddReseller_" & ResellerName & ".txt" & """")
+        CommandForAddingReseller.Append("Call " & ImportBase.QuoteForBatch(EPW40_CLICMD_FQN) & " -t reseller -f " & ImportBase.QuoteForBatch(ResellerMigrationXML_FQName) & _
+                                        " -u " & ImportBase.QuoteForBatch(UserId) & " -p " & ImportBase.QuoteForBatch(Password) & " > " & ImportBase.QuoteForBatch(m_RootOfImportFolder & ImportLogFolderRelativePath & "\" & "AddReseller_" & ResellerName & ".txt"))
         ServerImportManager.m_objImportLog.AddToLog(3074, True, Nothing, Nothing, ResellerName)
 
         Return CommandForAddingReseller.ToString()
@@ -223,8 +223,8 @@ Public Class ResellerCollectionManager
 
         EPW40_CLICMD_FQN = EPW40DataReader.GetEPW40CLIPath & "\" & "updateobj.exe"
 
-        CommandForAddingReseller.Append("Call " & """" & EPW40_CLICMD_FQN & """" & " -t reseller -f " & """" & ResellerMigrationXML_FQName & """" & _
-                                        " -u " & UserId & " -p " & Password & " > " & """" & m_RootOfImportFolder & ImportLogFolderRelativePath & "\" & stdOutFileName & """")
+        CommandForAddingReseller.Append("Call " & ImportBase.QuoteForBatch(EPW40_CLICMD_FQN) & " -t reseller -f " & ImportBase.QuoteForBatch(ResellerMigrationXML_FQName) & _
+                                        " -u " & ImportBase.QuoteForBatch(UserId) & " -p " & ImportBase.QuoteForBatch(Password) & " > " & ImportBase.QuoteForBatch(m_RootOfImportFolder & ImportLogFolderRelativePath & "\" & stdOutFileName))
         ServerImportManager.m_objImportLog.AddToLog(3074, True, Nothing, Nothing, ResellerName)
 
         Return CommandForAddingReseller.ToString()

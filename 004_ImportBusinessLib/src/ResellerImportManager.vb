@@ -22,6 +22,8 @@ Public Class ResellerImportManager
         MyBase.New(RootFolderForImport, ResellerName, Reseller_UserID, Reseller_Password)
         ServerImportManager.m_objImportLog.AddToLog(3168, True, Nothing, Nothing, ResellerName)
         m_resellerName = ResellerName
+        m_reseller_UserID = Reseller_UserID
+        m_reseller_Pwd = Reseller_Password
         m_MailUsrFile = MailuserFile
         m_ToolPath = Toolpath
         ServerImportManager.m_objImportLog.AddToLog(3170, True, Nothing, Nothing, ResellerName)

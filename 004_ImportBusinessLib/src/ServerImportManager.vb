@@ -61,19 +61,19 @@ Public Class ServerImportManager
                     m_objImportLog.SetProgressLabelTextForCmdExecution = LogManager.m_batchFileText
                     ' Wait=True blocks until the script exits, so the scripts run one after
                     ' another and each sees the previous one's results.
-                    Shell(m_RootOfImportFolder & CommandFileName_Path, AppWinStyle.Hide, True)
+                    Shell("""" & m_RootOfImportFolder & CommandFileName_Path & """", AppWinStyle.Hide, True)
                     m_objImportLog.SetProgressLabelTextForCmdExecution = LogManager.m_batchFileCompletedText
                 End If
                 ' Cleared before PostImport.bat, so that script runs without the migration flag.
                 DeleteMigrationRegistrykey()
                 If FileManager.IsFilePresent(m_RootOfImportFolder & COMMANDFILENAME_PATHPOSTIMPORT) = True Then
                     m_objImportLog.SetProgressLabelTextForCmdExecution = LogManager.m_batchFileText
-                    Shell(m_RootOfImportFolder & COMMANDFILENAME_PATHPOSTIMPORT, AppWinStyle.Hide, True)
+                    Shell("""" & m_RootOfImportFolder & COMMANDFILENAME_PATHPOSTIMPORT & """", AppWinStyle.Hide, True)
                     m_objImportLog.SetProgressLabelTextForCmdExecution = LogManager.m_batchFileCompletedText
                 End If
                 If FileManager.IsFilePresent(m_RootOfImportFolder & COMMANDFILEADJUSTQUOTAFILE) = True Then
                     m_objImportLog.SetProgressLabelTextForCmdExecution = LogManager.m_batchFileText
-                    Shell(m_RootOfImportFolder & COMMANDFILEADJUSTQUOTAFILE, AppWinStyle.Hide, True)
+                    Shell("""" & m_RootOfImportFolder & COMMANDFILEADJUSTQUOTAFILE & """", AppWinStyle.Hide, True)
                     m_objImportLog.SetProgressLabelTextForCmdExecution = LogManager.m_batchFileCompletedText
                 End If
 
@@ -171,10 +171,12 @@ Public Class ServerImportManager
 
             objCertObj.ServerName = Utility.GetServerName()
             objCertObj.UserName = "minonex"
-            objCertObj.UserPassword = "<user-password>"
+            ' The passwords are settings of the tool (its .exe.config); the .pfx password is the one
+            ' the export protected the file with.
+            objCertObj.UserPassword = Configuration.ConfigurationManager.AppSettings("CertificateUserPassword")
             ' This is the metabase path of the site, for example "W3svc/3".
             objCertObj.InstanceName = "W3svc/" & objIISHelper.GetSiteIDFromName()
-            objCertObj.Import(certPath, "<pfx-password>", True, True)
+            objCertObj.Import(certPath, Configuration.ConfigurationManager.AppSettings("CertificatePassword"), True, True)
             'Update the SSL properties of the site
             UpdateSSLProperties(domainName, objIISHelper)
         End If

@@ -70,7 +70,7 @@ Public Class SiteImportManager
         Dim objEPW40DataReader As New EPW40DataReader
         m_objImportLog.AddToLog(3094, , m_DomainName)
 
-        Return objEPW40DataReader.ifSiteExists(m_DomainName)
+        Return objEPW40DataReader.ifSiteExists(DomainName)
 
     End Function
 
@@ -156,6 +156,8 @@ Public Class SiteImportManager
         End If
 
         m_objImportLog.AddToLog(3110)
+        ' With no service of that name the property has no value, as for a missing key.
+        If currentService Is Nothing OrElse currentService.SelectSingleNode("Name").InnerText <> serviceName Then Return Nothing
         Return GetPropertyNodeValueFromSOAP(currentService.SelectSingleNode("config"), propertyName)
 
     End Function

@@ -88,7 +88,7 @@ Public Class UserImportManager
         Dim CurrentUser As String
         Dim ReturnListOfUsersForSite As New Hashtable()
         For Each CurrentUser In m_ListOfAllUsers.Keys
-            If CurrentUser.EndsWith(SiteName) Then
+            If CurrentUser.EndsWith("@" & SiteName) Then
                 Dim loc As Integer
                 loc = CurrentUser.IndexOf("@")
                 Dim User As String
@@ -172,8 +172,7 @@ Public Class UserImportManager
         Dim length As Integer
         Dim record() As String
 
-        ' Errors are swallowed here. If no file is read, record stays Nothing and the loop below
-        ' throws.
+        ' A password file that cannot be read stops the site's user import with its own error.
         Try
             FileManager.GetFileListOfGivenExtension("txt", m_RootOfImportFolder & "\Password", fileList)
             ArrFiles = fileList.ToArray()
@@ -181,6 +180,7 @@ Public Class UserImportManager
             objFileMgr = Nothing ' Set to nothing so the garbage collector can dispose this immideately
 
         Catch e As Exception
+            Throw
         End Try
 
         For Each eachrecord As String In record
@@ -208,7 +208,7 @@ Public Class UserImportManager
     ''' <summary>
     ''' Credentials and shortname must be loaded first because every command and template below uses
     ''' them. Errors from reading the user file reach the caller. Errors inside the Try end the
-    ''' remaining users of this site without logging.
+    ''' remaining users of this site and are logged.
     ''' </summary>
     Public Function Importusers()
         ' Get Site Adim username and password 
@@ -301,7 +301,8 @@ Public Class UserImportManager
             End If
 
         Catch ex As Exception
-
+            ' The remaining users of this site are left out; the log says so.
+            ServerImportManager.m_objImportLog.AddToLog(4350, False, ex.StackTrace, m_DomainName)
         End Try
     End Function
 

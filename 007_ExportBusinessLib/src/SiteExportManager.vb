@@ -352,8 +352,9 @@ Public Class SiteExportManager
                 ' The .pfx goes into w3svc_2.0.0\wwwroot, which the folder step does not
                 ' create. This step therefore runs after ExportSiteData. The flags export the
                 ' private key without the chain and leave the certificate installed on the
-                ' site.
-                objCertObj.Export(m_OwnerRootFolderName & "\" & m_domainName & "\Services\WebHosting_2.0.0\w3svc_2.0.0\wwwroot\" & m_domainName & ".pfx", "minonex", True, False, False)
+                ' site. The .pfx password is a setting of the tool (its .exe.config), which the
+                ' import reads the file with.
+                objCertObj.Export(m_OwnerRootFolderName & "\" & m_domainName & "\Services\WebHosting_2.0.0\w3svc_2.0.0\wwwroot\" & m_domainName & ".pfx", Configuration.ConfigurationManager.AppSettings("CertificatePassword"), True, False, False)
                 SaveIfSSLAccessibleThroughHTTP()
             End If
         End If

@@ -59,6 +59,9 @@ Public Class ImportTests
     Public Sub ConsoleRefusesBadInput()
         Dim folder As String = CopyFixture()
         Assert.Contains("The command syntax is > FenvoMex.exe -f", Kit.RunConsole("FenvoMex.exe", "").Output)
+        Dim missing As String = Path.Combine(folder, "missing.xml")
+        Assert.EndsWith(missing & " File is not present" & Environment.NewLine & "Error Loading XML. Please check the XML" & Environment.NewLine,
+                     Kit.RunConsole("FenvoMex.exe", "-f """ & missing & """").Output)
         Assert.Contains("Root Element of XML should be EPWImport", Kit.RunConsole("FenvoMex.exe", "-s ""<Import/>""").Output)
         Assert.Equal("Invalid parameter XML", LastImportLogTask())
         Assert.Contains("AppliancePassword tag should be present only once XML.", Kit.RunConsole("FenvoMex.exe", "-s ""<EPWImport><FolderPath>x</FolderPath>" & ADMIN & "</EPWImport>""").Output)
@@ -99,9 +102,10 @@ Public Class ImportTests
         Dim resellerBat As String = File.ReadAllText(Path.Combine(export36, "Command", "Reseller.bat"))
         Assert.Contains("addobj.exe"" -t reseller -f", resellerBat)
         Assert.Contains("updateobj.exe"" -t reseller -f", resellerBat)
+        Assert.Contains(" -u ""Administrator"" -p ""Target-102"" > ", resellerBat)
         Dim importBat As String() = File.ReadAllLines(Path.Combine(export36, "Command", "Import.bat"))
         Assert.Equal(2, importBat.Count(Function(line) line.Contains("ImportObj.exe"" -t org")))
-        Assert.Equal(2, importBat.Count(Function(line) line.Contains("AddObj.exe"" -t user -f")))
+        Assert.Equal(2, importBat.Count(Function(line) line.Contains("AddObj.exe"" -t user -f") AndAlso line.Contains(" -u ""alphaadmin@alpha"" -p ""K7pw-alpha"" > ")))
         Assert.Single(importBat, Function(line) line.Contains("fixfp.vbs"" ""alpha.com"""))
         Assert.Contains("Adjust_acme.xml", File.ReadAllText(Path.Combine(export36, "Command", "AdjustReseller.bat")))
         Assert.Contains("  Call ", output)
@@ -156,6 +160,9 @@ Public Class ImportTests
         ServerImportManager.m_ShowTruncateUserWindowMessage = TruncateUsernameMessage.BTNCLICK.YesToAll
         Try
             Call New UserImportManager("@ApplianceAdmin@", export36, "Administrator", "Target-102", "alpha.com", Path.Combine(export36, "MailUserFile.txt"), Kit.KitPath).Importusers()
+            ' Without the user template (no XMLTemplates under this tool path) the site's users are left out, and the log says so.
+            Call New UserImportManager("@ApplianceAdmin@", export36, "Administrator", "Target-102", "alpha.com", Path.Combine(export36, "MailUserFile.txt"), export36).Importusers()
+            Assert.Contains("Importing the mail users of site alpha.com failed", ServerImportManager.m_objImportLog.GetLog().Tables(0).Rows.Cast(Of DataRow).Select(Function(row) CStr(row("Task"))))
         Finally
             ServerImportManager.m_objImportLog.CloseConnection()
             ServerImportManager.m_objStatusLog.CloseConnection()
