@@ -172,6 +172,7 @@ INSERT INTO LogMaster (taskId, Task, ClassName, FunctionName, IsResellerNameRequ
 (2392, 'DSNs of @domainname listed', 'ODBCServiceData', 'InitialiseDSNList', 0, 1, 0),
 (2394, 'Setting the ODBC service values of @domainname', 'ODBCServiceData', 'GetODBCServiceData', 0, 1, 0),
 (2396, 'ODBC service values of @domainname set', 'ODBCServiceData', 'GetODBCServiceData', 0, 1, 0),
+(2398, 'Writing the ODBC service data of @domainname to its template', 'ODBCServiceData', 'WriteODBCServiceData', 0, 1, 0),
 (2400, 'ODBC service data of @domainname written to its template', 'ODBCServiceData', 'WriteODBCServiceData', 0, 1, 0),
 (2402, 'Listing the FTP virtual directories', 'FTPVDListData', 'GetVDListData', 0, 0, 0),
 (2404, 'FTP virtual directories listed', 'FTPVDListData', 'GetVDListData', 0, 0, 0),

@@ -155,11 +155,11 @@ Public Class DataManager
         ServerExportManager.m_objExportLog.AddToLog(LogResourceIDConstants.Log_Export_Appliance_CopyFTPData, True, m_domainname)
         If IsServiceEnabled(SiteExportManager.ServiceType.msftpsvc, m_Services) Then
             FolderManager.CreateFolder("Public", m_targetPath & "\msftpsvc_2.0.0")
-            FolderManager.CopyFolder(m_sourcePath & "\InetPub\ftproot", m_targetPath & "\msftpsvc_2.0.0", m_ExcludeFolderList, m_ExcludeFileList)
+            FolderManager.CopyFolder(m_sourcePath & "\InetPub\ftproot", m_targetPath & "\msftpsvc_2.0.0", Nothing, m_ExcludeFileList)
         Else
             ' With FTP disabled, ftproot is still exported, but into the file-system data,
-            ' because CopyFSData excluded it.
-            FolderManager.CopyFolder(m_sourcePath & "\InetPub\ftproot", m_targetPath & "\fsdata\InetPub", m_ExcludeFolderList, m_ExcludeFileList)
+            ' because CopyFSData excluded it. Its subfolders go with it.
+            FolderManager.CopyFolder(m_sourcePath & "\InetPub\ftproot", m_targetPath & "\fsdata\InetPub", Nothing, m_ExcludeFileList)
         End If
         ServerExportManager.m_objExportLog.AddToLog(LogResourceIDConstants.Log_Export_Appliance_CopyFTPData_End, True, m_domainname)
     End Sub
@@ -198,7 +198,7 @@ Public Class DataManager
         ServerExportManager.m_objExportLog.AddToLog(LogResourceIDConstants.Log_Export_Appliance_CopyMailData, True, , m_domainname)
         If IsServiceEnabled(SiteExportManager.ServiceType.winmail, m_Services) Then
             FolderManager.CreateFolder("\mail_1.5.0", m_targetPath)
-            FolderManager.CopyFilesAndFolders(m_sourcePath & "\mail", m_targetPath & "\mail_1.5.0", m_ExcludeFileList, Nothing)
+            FolderManager.CopyFilesAndFolders(m_sourcePath & "\mail", m_targetPath & "\mail_1.5.0", Nothing, m_ExcludeFileList)
         Else
             FolderManager.CopyFolder(m_sourcePath & "\mail", m_targetPath & "\fsdata", Nothing, m_ExcludeFileList)
         End If

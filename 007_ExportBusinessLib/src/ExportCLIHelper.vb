@@ -201,6 +201,9 @@ Public Class ExportCLIHelper
         If Not IsSingleNode(m_xmlDoc.DocumentElement.SelectNodes("Sites")) Then
             Throw New CLIExceptions.InvalidXMLStructureException("Sites tag should be present only once XML.")
         End If
+        If Not IsSingleNode(m_xmlDoc.DocumentElement.SelectNodes("MailUserFile")) Then
+            Throw New CLIExceptions.InvalidXMLStructureException("MailUserFile tag should be present only once XML.")
+        End If
         ValidateSiteXMLTag()
     End Sub
 
@@ -329,7 +332,8 @@ Public Class ExportCLIHelper
 
     Private Sub ConfirmToOverWriteFolder(ByVal objServerExportManager As ServerExportManager, ByVal errorMessage As String)
         Console.WriteLine(errorMessage)
-        Dim res As String = Console.ReadLine()
+        ' The end of the input answers N.
+        Dim res As String = If(Console.ReadLine(), "N")
 
         ' Only Y or N, in any case, ends the prompt. Any other answer asks the same question
         ' again.

@@ -139,7 +139,7 @@ Public Class ExportInputChecker
         Catch e As Exception
             ErrorsPresent = True
             ReDim Preserve ErrorsArray(ErrorIndex)
-            ErrorsArray(ErrorIndex) = "Invalid line at line : " & CStr(LineNumber)
+            ErrorsArray(ErrorIndex) = "Invalid line at line : " & CStr(LineNumber) & " (" & e.Message & ")"
             ErrorIndex += 1
             Return True
         End Try

@@ -86,6 +86,7 @@ Public Class ODBCServiceData
         oldSqlDSNList = ODBCData.GetActualSQLDSNList(siteAdmin)
         oldAccessDSNlist = ODBCData.GetActualAccessDSNList(domainName)
 
+        m_DomainName = domainName
         Call InitialiseDSNList(oldSqlDSNList, oldAccessDSNlist)
 
         If IsNothing(oldSqlDSNList) Then
@@ -109,8 +110,6 @@ Public Class ODBCServiceData
         If m_TotalAccessDSNCount < m_CurrentAccessDSNCount Then
             m_TotalAccessDSNCount = m_CurrentAccessDSNCount
         End If
-
-        m_DomainName = domainName
 
         ServerExportManager.m_objExportLog.AddToLog(2388, True, Nothing, domainName, Nothing)
     End Sub
@@ -167,7 +166,7 @@ Public Class ODBCServiceData
 
     Public Function WriteODBCServiceData() As Object
 
-        ServerExportManager.m_objExportLog.AddToLog(2394, True, Nothing, m_DomainName, Nothing)
+        ServerExportManager.m_objExportLog.AddToLog(2398, True, Nothing, m_DomainName, Nothing)
 
         Call WriteClassDataToXMLFile(GetODBCServiceData)
 

@@ -296,14 +296,14 @@ Public Class ResellerExportManager
     ''' counted in the registry (totalSites) but not found on the server add 5 each to both
     ''' totals. Example: with totalSites 4 and two sites found holding 3 and 7 SQL DSNs, the SQL
     ''' total is 5 + 7 + (4 - 2) * 5 = 22. Results are added to the ByRef totals, so callers
-    ''' pass them in as zero. With no sites found, both totals stay as passed, whatever
-    ''' totalSites is.
+    ''' pass them in as zero. With no sites found, each counted site adds 5.
     ''' </summary>
     Private Function CalculateDSNQuotaForSQLAndAccess(ByVal totalSites As Integer, ByRef totalSQLQuota As Integer, _
                          ByRef totalAccessQuota As Integer) As Integer
 
         Dim siteName As String
         Dim resellerSites As String() = Me.GetResellerSiteList()
+        If resellerSites Is Nothing Then resellerSites = New String() {}
 
         ' Get the quota
         If Not resellerSites Is Nothing Then
@@ -518,12 +518,15 @@ Public Class ResellerExportManager
     End Sub
 
     ''' <summary>
-    ''' Writes &lt;name&gt;.xml once and sets m_drResellerDetails. When the file already exists,
-    ''' neither happens.
+    ''' Sets m_drResellerDetails and writes &lt;name&gt;.xml once. When the file already exists,
+    ''' it is left as it is.
     ''' </summary>
     Private Sub CreateResellerAddXML()
 
         m_objExportLog.AddToLog(MessageID.MSG_CREATE_SITE_XML_FOR_RESELLER_MANAGER)
+        ' The Update and Adjust XML steps read this row after this method returns, also when an
+        ' earlier run already wrote the file.
+        m_drResellerDetails = GetResellerDetails()
 
         'Check if the reseller XML exists or not
         If Not IsResellerAddXMLExists() Then
@@ -535,8 +538,6 @@ Public Class ResellerExportManager
 
             'Getting info. from regitsryHelper to be stored in Hash Table.
             resellerAttributes = GetResellerAdminInfo()
-            ' The Update and Adjust XML steps read this row after this method returns.
-            m_drResellerDetails = GetResellerDetails()
 
             'Setting values to be updated in XML
             XmlDoc.SelectSingleNode("reseller/generalinfo/" _

@@ -172,7 +172,8 @@ Public Class ServerExportManager
             FolderManager.DeleteFolder(m_rootFolderForExport & "\Export36")
         End If
 
-        If FolderManager.IsFolderPresent(m_tagetFolderPath & "\Export36") Then
+        ' An empty target names no folder.
+        If m_tagetFolderPath <> "" AndAlso FolderManager.IsFolderPresent(m_tagetFolderPath & "\Export36") Then
             FolderManager.DeleteFolder(m_tagetFolderPath & "\Export36")
         End If
         m_objExportLog.AddToLog(2776, True, Nothing, Nothing, Nothing)

@@ -151,6 +151,8 @@ Public Class ServiceInfoBase
                 Exit For
             End If
         Next
+        ' With no match the loop leaves the last node; there is no node of that service then.
+        If objNode IsNot Nothing AndAlso objNode("Name").InnerText <> stringAttributeValue Then objNode = Nothing
 
         m_objExportLog.AddToLog(2320)
 
@@ -255,6 +257,7 @@ Public Class ServiceInfoBase
         If IsNothing(p_Data) Then
             sow.Serialize(stream, New Object)
             m_objExportLog.AddToLog(2340)
+            Return Encoding.UTF8.GetString(stream.GetBuffer(), 0, CInt(stream.Length))
         Else
             sow.Serialize(stream, p_Data)
             ' GetBuffer returns the whole internal buffer, which can be longer than the data.
@@ -285,7 +288,7 @@ Public Class ServiceInfoBase
             System.Console.WriteLine("Failed to write. Reason: " & Excp.Message)
             Throw
         Finally
-            fsFile.Close()
+            If fsFile IsNot Nothing Then fsFile.Close()
         End Try
     End Sub
 

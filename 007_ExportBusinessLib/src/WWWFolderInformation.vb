@@ -86,13 +86,12 @@ Public Class WWWFolderInformation
            End If
            Dim strToBeFetchedFromHomeDir As String = SiteExportManager.GetDataFullPathForSite(m_domainname)
 
-           ' Keeps only the text after the site data folder. With data folder "D:\Data\site", the
-           ' home dir "D:\Data\site\ROOT\app" becomes "\ROOT\app".
-           Dim intIndex As Integer = homeDir.IndexOf(strToBeFetchedFromHomeDir) + strToBeFetchedFromHomeDir.Length
+           ' Keeps only the text after the site data folder, in any case as Windows paths are. With
+           ' data folder "D:\Data\site", the home dir "D:\Data\site\ROOT\app" becomes "\ROOT\app".
+           Dim intIndex As Integer = homeDir.IndexOf(strToBeFetchedFromHomeDir, StringComparison.OrdinalIgnoreCase) + strToBeFetchedFromHomeDir.Length
            homeDir = homeDir.Substring(intIndex)
-           ' The site's own root folder maps to "\". The comparison is case-sensitive, so "\root"
-           ' is left unchanged.
-           If homeDir = "\ROOT" Then
+           ' The site's own root folder maps to "\", "\root" too.
+           If String.Equals(homeDir, "\ROOT", StringComparison.OrdinalIgnoreCase) Then
                homeDir = "\"
            End If
            ServerExportManager.m_objExportLog.AddToLog(2490, True, Nothing, Nothing, Nothing)

@@ -49,9 +49,9 @@ Public Class WWWVDListData
 			homeDir = CType(vdm.Properties("Path").Value, String)
 			strDataStorageFullPath = SiteExportManager.GetDataFullPathForSite(m_DomainName)
 			' A directory is kept only if its name is not excluded and its physical Path lies
-			' under the site's data folder. And does not short-circuit, so both sides are
-			' always evaluated.
-			If (Not isPresentInExcludeFolderList(vdm.Name)) And homeDir.StartsWith(strDataStorageFullPath) Then
+			' under the site's data folder, in any case. And does not short-circuit, so both
+			' sides are always evaluated.
+			If (Not isPresentInExcludeFolderList(vdm.Name)) And homeDir.StartsWith(strDataStorageFullPath, StringComparison.OrdinalIgnoreCase) Then
 				m_VirtualFolderList(index) = New WWWFolderInformation(vdm.Parent.Path, vdm.Name, CType(vdm.Properties("Path").Value, String), m_DomainName)
 				index = index + 1
 			End If

@@ -322,6 +322,8 @@ Public Class WebHostingData : Inherits ServiceInfoBase
                 Exit For
             End If
         Next
+        ' With no match the loop leaves the last node; there is no node of that service then.
+        If objNode IsNot Nothing AndAlso objNode("ServiceName").InnerText <> stringAttributeValue Then objNode = Nothing
 
         m_objExportLog.AddToLog(2582, , , m_DomainName)
 

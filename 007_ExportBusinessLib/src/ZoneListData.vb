@@ -116,6 +116,8 @@ Public Class ZoneListData
 		'Read the file data line by line. Build the Class ZoneDetails for each domain.
 		For Each line In fileData
 			splitStrings = line.Split(New Char() {CType(vbTab, Char)})
+			' A blank line, or one without a value field, holds no record.
+			If splitStrings.Length < 4 Then Continue For
 			recordType = GetRecordType(line)
 
 			' The SOA value is blanked so the record starts as "name|SOA|", and the following
@@ -137,9 +139,10 @@ Public Class ZoneListData
 				' therefore start with an SOA line, or zoneIndex - 1 is -1 here.
 				m_domainList(zoneIndex - 1).AddDomainDetails(splitStrings(0), splitStrings(2), splitStrings(3))
 				index = index + 1
-			Else
+			ElseIf recordType = "" Then
 				' Each continuation field gets a trailing "," so fields stay separated, and
-				' TrimSOARecord strips the end once all lines are read.
+				' TrimSOARecord strips the end once all lines are read. Records of other types
+				' (TXT, SRV, AAAA, PTR) are left out.
 				m_domainList(zoneIndex - 1).AppendSOARecord(splitStrings(3) + ",")
 			End If
 

@@ -72,6 +72,7 @@ Public Class ExportConsoleTests
                                     "Appliance/Sites/alpha.com/Services/WebHosting_2.0.0/w3svc_2.0.0/wwwroot/CustomErrorFiles/404.htm",
                                     "Appliance/Sites/alpha.com/Services/WebHosting_2.0.0/mysql_1.5.0/mysql_data/alphaadmin_db/db.opt",
                                     "Appliance/Sites/alpha.com/Services/WebHosting_2.0.0/fsdata/db/alpha.mdb",
+                                    "Appliance/Sites/alpha.com/Services/WebHosting_2.0.0/msftpsvc_2.0.0/ftproot/home/ftpuser/notes.txt",
                                     "Resellers/Reseller Migration XMLs/acme.xml", "Resellers/Reseller Migration XMLs/Update_acme.xml",
                                     "Resellers/Reseller Migration XMLs/Adjust_acme.xml", "Resellers/acme/Logo/acme.gif",
                                     "Resellers/acme/Site Migration XMLs/gamma.org.xml", "Resellers/acme/Sites/gamma.org/info.xml"}
@@ -114,7 +115,12 @@ Public Class ExportConsoleTests
         ' FTP is on in the registry, and so in its data.
         Dim ftpStatus As Xml.XmlNode = alpha.SelectSingleNode("//VirtualServiceComponentData[Name='msftpsvc']//item[_key='Status']/_value")
         Assert.Equal("true", ftpStatus.InnerText)
-        Assert.Contains("alpha.com.|MX|10 mail.alpha.com.", File.ReadAllText(Path.Combine(sites, "alpha.com/Services/WebHosting_2.0.0/msdns_2.0.0/zonelist.xml")))
+        Dim zones As String = File.ReadAllText(Path.Combine(sites, "alpha.com/Services/WebHosting_2.0.0/msdns_2.0.0/zonelist.xml"))
+        Assert.Contains("alpha.com.|MX|10 mail.alpha.com.", zones)
+        ' The zone file's blank line and TXT record leave the SOA record as it is.
+        Assert.Contains(">alpha.com.|SOA|2024010101,3600,600,86400,3600<", zones)
+        ' The metabase names the virtual directory's folder in other letter case than the registry.
+        Assert.Contains(">\InetPub\wwwroot\docs<", File.ReadAllText(Path.Combine(sites, "alpha.com/Services/WebHosting_2.0.0/w3svc_2.0.0/vdlist.xml")))
 
         Dim beta As New Xml.XmlDocument
         beta.Load(Path.Combine(sites, "beta.net/Services/WebHosting_2.0.0/info.xml"))
@@ -142,6 +148,11 @@ Public Class ExportConsoleTests
             output = Export(Params("Site-by-Site", "<Org>gamma.org</Org>"))
             Assert.Contains("The site gamma.org has Disk space quota set to unlimited", output)
             Assert.False(Directory.Exists(Path.Combine(TempFolder, "Export36")))
+
+            ' The five sites the reseller counts are not on the server: 5 SQL DSNs each.
+            File.WriteAllText(gammaValues, gamma.Replace(">acme<", "><"))
+            Export(Params("Server"))
+            Assert.Contains("""# of SQL DSNs"">25<", File.ReadAllText(Path.Combine(TempFolder, "Export36/Resellers/Reseller Migration XMLs/Update_acme.xml")))
         Finally
             File.WriteAllText(resellerValues, reseller)
             File.WriteAllText(gammaValues, gamma)
@@ -176,6 +187,7 @@ Public Class ExportConsoleTests
 
         Assert.Contains("Root Element of XML should be EPW36Export", Export("<EPW35Export/>"))
         Assert.Contains("TemporaryFolderPath tag should be present only once XML.", Export(Params("Server").Replace("<ExportType>", "<TemporaryFolderPath/><ExportType>")))
+        Assert.Contains("MailUserFile tag should be present only once XML.", Export(Params("Server").Replace("<MailUserFile></MailUserFile>", "")))
         Assert.Contains("Sites need not be mentioned for server export.", Export(Params("Server", "<Org>alpha.com</Org>")))
         Assert.Contains("Please Enter site names for export", Export(Params("Site-by-Site")))
         Assert.Contains("No Valid Site Names present for export", Export(Params("Site-by-Site", "<Org>nosuch.com</Org>")))
