@@ -144,12 +144,13 @@ Public Class frmExportLog
                 If lvwLog.SelectedItems(0).SubItems(3).Text = "Failure" Then
                     ' Opening the file first, without creating it, makes a missing path fail here
                     ' before Notepad starts.
-                    myFile = flsys.OpenTextFile(lvwLog.Items(0).SubItems(3).Text, Scripting.IOMode.ForReading, False, Scripting.Tristate.TristateFalse)
-                    Shell("Notepad " + lvwLog.Items(0).SubItems(3).Text, AppWinStyle.NormalFocus)
+                    myFile = flsys.OpenTextFile(lvwLog.SelectedItems(0).SubItems(3).Text, Scripting.IOMode.ForReading, False, Scripting.Tristate.TristateFalse)
+                    myFile.Close()
+                    Shell("Notepad " + lvwLog.SelectedItems(0).SubItems(3).Text, AppWinStyle.NormalFocus)
                 End If
             End If
         Catch Ex As IO.FileNotFoundException
-            MsgBox("File does not exists on " + lvwLog.Items(0).SubItems(3).Text, MsgBoxStyle.Critical, MODULE_NAME)
+            MsgBox("File does not exists on " + lvwLog.SelectedItems(0).SubItems(3).Text, MsgBoxStyle.Critical, MODULE_NAME)
         Finally
             flsys = Nothing
         End Try

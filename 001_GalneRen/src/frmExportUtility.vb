@@ -82,8 +82,10 @@ Public Class frmExportUtility
     End Sub
 
     Private Sub cmdExport_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdExport.Click
+        Dim objExportLog As WindowsUtilityLib.LogManager = Nothing
         Try
-            ServerExportManager.m_objExportLog = New WindowsUtilityLib.ExportLogManager(WindowsUtilityLib.Utility.GetToolPathForUI() & "\Database\MigrationLog.mdb", Nothing)
+            objExportLog = New WindowsUtilityLib.ExportLogManager(WindowsUtilityLib.Utility.GetToolPathForUI() & "\Database\MigrationLog.mdb", Nothing)
+            ServerExportManager.m_objExportLog = objExportLog
             ServerExportManager.m_objExportLog.SetProgressLabel = Me.lblProgressMessage
             ServerExportManager.m_objExportLog.FlushLog()
             SetInputVariables()
@@ -142,9 +144,10 @@ Public Class frmExportUtility
             ServerExportManager.m_objExportLog.WriteToTextFile()
         Finally
             ' Runs after Start, so this log instance is closed whether validation failed or
-            ' the thread was launched.
-            ServerExportManager.m_objExportLog.CloseConnection()
-            ServerExportManager.m_objExportLog = Nothing
+            ' the thread was launched. The thread opens a log of its own, which may already be
+            ' the shared one: the shared log is cleared only while it is still this one.
+            objExportLog.CloseConnection()
+            Interlocked.CompareExchange(ServerExportManager.m_objExportLog, Nothing, objExportLog)
         End Try
 
     End Sub
@@ -167,11 +170,11 @@ Public Class frmExportUtility
                 doc.Load(WindowsUtilityLib.Utility.GetToolPathForUI() & xmlTemplateRelativePath)
                 nodeList = doc.DocumentElement.SelectNodes("ExportPath")
                 For Each node In nodeList
-                    node.Item("SourcePath").InnerXml = txtTempFolder.Text
+                    node.Item("SourcePath").InnerText = txtTempFolder.Text
                     ' An empty target leaves the stored destination as it was, so it can be
                     ' offered again when the box is ticked.
                     If txtTargetFolder.Text <> "" Then
-                        node.Item("DestinationPath").InnerXml = txtTargetFolder.Text
+                        node.Item("DestinationPath").InnerText = txtTargetFolder.Text
                     End If
                 Next
             End If
@@ -203,9 +206,9 @@ Public Class frmExportUtility
                 ' With several ExportPath nodes, the last one wins.
                 For Each node In nodelist
                     If p_PathFor = PathFor.Source Then
-                        xmlpath = node.Item("SourcePath").InnerXml
+                        xmlpath = node.Item("SourcePath").InnerText
                     Else
-                        xmlpath = node.Item("DestinationPath").InnerXml
+                        xmlpath = node.Item("DestinationPath").InnerText
                     End If
                 Next
             End If
@@ -228,20 +231,25 @@ Public Class frmExportUtility
 
         Dim bCompressWhileExport As Boolean = True
         Dim oCursor As Cursor
-        oCursor = Me.Cursor
+        Dim strMailUserFile As String
         Try
-            EnableDisableButtons(False)
-            Me.Cursor = Cursors.WaitCursor
-            ' Set cursor back to Default for Close button only
-            cmdCancel.Cursor = Cursors.Default
+            ' This runs on the export thread: the form's controls are used on the form's thread.
+            Me.Invoke(New MethodInvoker(Sub()
+                                            oCursor = Me.Cursor
+                                            EnableDisableButtons(False)
+                                            Me.Cursor = Cursors.WaitCursor
+                                            ' Set cursor back to Default for Close button only
+                                            cmdCancel.Cursor = Cursors.Default
+                                            strMailUserFile = txtMailuserFile.Text
+                                        End Sub))
             ' A new log manager is opened here because cmdExport_Click closes and clears its
             ' own one in Finally as soon as this thread has been started.
             ServerExportManager.m_objExportLog = New WindowsUtilityLib.ExportLogManager(WindowsUtilityLib.Utility.GetToolPathForUI() & "\Database\MigrationLog.mdb", Me.lblProgressMessage)
             Dim objExport36Data As ExportBusinessLib.ServerExportManager
             If frmExportWizard.sExportType = ServerExportManager.EXPORTTYPE.SERVER Then
-                objExport36Data = New ExportBusinessLib.ServerExportManager(txtMailuserFile.Text, ExportBusinessLib.ServerExportManager.EXPORTTYPE.SERVER, m_TempFolderName, m_applicationPath, m_TargetFolderName, Nothing)
+                objExport36Data = New ExportBusinessLib.ServerExportManager(strMailUserFile, ExportBusinessLib.ServerExportManager.EXPORTTYPE.SERVER, m_TempFolderName, m_applicationPath, m_TargetFolderName, Nothing)
             Else
-                objExport36Data = New ExportBusinessLib.ServerExportManager(txtMailuserFile.Text, ExportBusinessLib.ServerExportManager.EXPORTTYPE.SELECTED_SITES, m_TempFolderName, m_applicationPath, m_TargetFolderName, m_arrSelectedSiteData)
+                objExport36Data = New ExportBusinessLib.ServerExportManager(strMailUserFile, ExportBusinessLib.ServerExportManager.EXPORTTYPE.SELECTED_SITES, m_TempFolderName, m_applicationPath, m_TargetFolderName, m_arrSelectedSiteData)
             End If
 
             Dim strbFolderExists As New System.Text.StringBuilder("")
@@ -250,14 +258,13 @@ Public Class frmExportUtility
             strbFolderExists.Append(IIf(objExport36Data.IsExport36FolderPresentInTargetFolder = True, "Export36 folder is already present in the Target Folder." & vbNewLine, ""))
             If strbFolderExists.ToString <> "" Then
                 strbFolderExists.Append("Do you want to overwrite?")
-                If MsgBox(strbFolderExists.ToString, MsgBoxStyle.YesNo Or MsgBoxStyle.Information, "Minonex Pro for Windows Migration-Export Utility") = MsgBoxResult.No Then
+                If CType(Me.Invoke(New Func(Of MsgBoxResult)(Function() MsgBox(strbFolderExists.ToString, MsgBoxStyle.YesNo Or MsgBoxStyle.Information, "Minonex Pro for Windows Migration-Export Utility"))), MsgBoxResult) = MsgBoxResult.No Then
                     ResetUIAndObjects(oCursor)
-                    ' Called from the export thread itself, this sleeps five seconds and then
-                    ' aborts that same thread. The ThreadAbortException is raised again after
-                    ' each Catch, so the Catch below and Finally run and the thread then ends.
+                    ' Called from the export thread itself, this does nothing; Exit Sub ends
+                    ' the thread after Finally.
                     KillThread()
 
-                    cmdExport.Focus()
+                    Me.Invoke(New MethodInvoker(AddressOf cmdExport.Focus))
                     Exit Sub
                 Else
                     ' Yes removes the existing Export36 folder before the new export writes
@@ -270,41 +277,45 @@ Public Class frmExportUtility
             sMessage = objExport36Data.CheckIfResellerInformationFilledInExcel
             ' Nothing means the reseller data is complete; any text is the reason to stop.
             If Not IsNothing(sMessage) Then
-                MsgBox(sMessage, MsgBoxStyle.Critical, "Minonex Pro for Windows Migration-Export Utility")
+                Me.Invoke(New MethodInvoker(Sub() MsgBox(sMessage, MsgBoxStyle.Critical, "Minonex Pro for Windows Migration-Export Utility")))
                 ResetUIAndObjects(oCursor)
                 KillThread()
                 Exit Sub
             End If
             ' cmdCancel_Click chooses between cancelling and ending the application by this
             ' exact caption, so this string, "&Close" and the check there must stay the same.
-            cmdCancel.Text = "&Cancel"
+            Me.Invoke(New MethodInvoker(Sub() cmdCancel.Text = "&Cancel"))
             objExport36Data.Export()
 
             Call ServerExportManager.m_objExportLog.AddToLog(2602, True, Nothing, Nothing, Nothing)
 
             ResetUIAndObjects(oCursor, "Export completed. Please check the status in the Log File.", 100)
 
-            MsgBox("Export completed. Please check the status in the Log File.", MsgBoxStyle.Information, "Minonex Pro for Windows Migration-Export Utility")
+            Me.Invoke(New MethodInvoker(Sub() MsgBox("Export completed. Please check the status in the Log File.", MsgBoxStyle.Information, "Minonex Pro for Windows Migration-Export Utility")))
 
             KillThread()
         Catch ex As System.Threading.ThreadAbortException
             ResetUIAndObjects(oCursor)
         Catch ex As Exception
-            MsgBox("Export failed. Please check the log files.", MsgBoxStyle.Critical, "Minonex Pro for Windows Migration-Export Utility")
+            Me.Invoke(New MethodInvoker(Sub() MsgBox("Export failed. Please check the log files.", MsgBoxStyle.Critical, "Minonex Pro for Windows Migration-Export Utility")))
             ResetUIAndObjects(oCursor, "Export failed. Please check the log files.")
             KillThread()
         Finally
             ' Runs on every exit, so the log text file is written even after an abort, and
             ' Export Log becomes the default button.
             ServerExportManager.m_objExportLog.WriteToTextFile()
-            cmdExportLog.NotifyDefault(True)
-            cmdExport.NotifyDefault(False)
-            cmdExportLog.Focus()
+            Me.Invoke(New MethodInvoker(Sub()
+                                            cmdExportLog.NotifyDefault(True)
+                                            cmdExport.NotifyDefault(False)
+                                            cmdExportLog.Focus()
+                                        End Sub))
         End Try
 
     End Sub
 
     Private Function ResetUIAndObjects(ByVal prevCursor As Cursor, Optional ByVal msg As String = Nothing, Optional ByVal progressValue As Integer = 0)
+        ' The export thread calls this too: the controls are changed on the form's thread.
+        If Me.InvokeRequired Then Return Me.Invoke(New Func(Of Cursor, String, Integer, Object)(AddressOf ResetUIAndObjects), prevCursor, msg, progressValue)
         cmdHistory.Enabled = True
         cmdCancel.Text = "&Close"
         Me.Cursor = prevCursor
@@ -401,9 +412,8 @@ Public Class frmExportUtility
     Private Sub cmdHistory_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdHistory.Click
         Dim applicationPath As String = WindowsUtilityLib.Utility.GetToolPathForUI
         Dim logPath As String()
-        ' Directory.GetFiles throws if the Log History folder does not exist; only an existing
-        ' folder with no .txt files reaches the message below.
-        logPath = Directory.GetFiles(applicationPath & "\Log History", "*.txt")
+        ' A missing Log History folder holds no log file either.
+        logPath = If(Directory.Exists(applicationPath & "\Log History"), Directory.GetFiles(applicationPath & "\Log History", "*.txt"), New String() {})
         If logPath.Length = 0 Then
             MsgBox("No log file present at " & applicationPath & "\Log History", MsgBoxStyle.Information, "Minonex Pro for Windows Migration-Export Utility")
             Exit Sub
@@ -439,7 +449,8 @@ Public Class frmExportUtility
 
     Private Function KillThread()
         Try
-            If exportThread.IsAlive Then
+            ' The export thread ends by itself when it calls this on its way out.
+            If exportThread.IsAlive AndAlso exportThread IsNot Thread.CurrentThread Then
                 ' This blocks the calling thread for five seconds before the abort is
                 ' requested, and when called from Cancel that is the UI thread.
                 Thread.Sleep(5000)
@@ -450,9 +461,9 @@ Public Class frmExportUtility
     End Function
 
     Private Sub frmExportUtility_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyDown
-        If e.KeyCode = Keys.Enter Then
-            ' KeyPreview is on, so Enter in any control starts the export. The handler is
-            ' called directly, so cmdExport's Enabled state does not stop it.
+        If e.KeyCode = Keys.Enter AndAlso cmdExport.Enabled Then
+            ' KeyPreview is on, so Enter in any control starts the export, unless the Export
+            ' button is disabled while an export runs.
             cmdExport_Click(sender, e)
         End If
     End Sub

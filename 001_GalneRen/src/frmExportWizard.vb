@@ -55,10 +55,7 @@ Partial Public Class frmExportWizard
             objExportUtilityForm.Show()
         End If
         'Close this wizard
-        Dim objExportWizard As frmExportWizard
-        objExportWizard = New frmExportWizard
-        objExportWizard.Close()
-        objExportWizard = Nothing
+        Me.Close()
     End Sub
 
     Private Sub frmExportWizard_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
@@ -69,6 +66,7 @@ Partial Public Class frmExportWizard
                 MsgBoxStyle.OKOnly + MsgBoxStyle.Critical, _
                 "Minonex Pro for Windows Migration-Export Utility")
                 Application.Exit()
+                Exit Sub
             End If
             Dim objInputChecker As New ExportInputChecker(ExportInputChecker.EXPORTUTILITYTYPE.UI)
             'Validate the sitemover setup before enabling the the Export options selection.

@@ -45,7 +45,7 @@ Public Class frmLogHistory
         Try
             Microsoft.VisualBasic.Shell("Notepad " + m_folderPath + "\" + lvwLogFiles.SelectedItems(0).SubItems(1).Text, AppWinStyle.NormalFocus)
         Catch ex As System.IO.FileNotFoundException
-            MsgBox("File does not exists on " + lblHeading.Text + "\" + lvwLogFiles.SelectedItems(0).SubItems(1).Text, MsgBoxStyle.Critical, "Minonex Pro for Windows Migration-Export Utility")
+            MsgBox("File does not exists on " + m_folderPath + "\" + lvwLogFiles.SelectedItems(0).SubItems(1).Text, MsgBoxStyle.Critical, "Minonex Pro for Windows Migration-Export Utility")
             Return
         End Try
     End Sub

@@ -228,12 +228,12 @@ Public Class frmSelection
         cmdGridPrev.Enabled = True
         cmdGridNext.Enabled = True
         cmdGridLast.Enabled = True
-        ' With a single page both checks apply, so all four buttons end up disabled.
+        ' With a single page, or none, both checks apply, so all four buttons end up disabled.
         If (m_currentPageNo = 0) Then
             cmdGridFirst.Enabled = False
             cmdGridPrev.Enabled = False
         End If
-        If (m_currentPageNo = m_totalNoOfPages - 1) Then
+        If (m_currentPageNo >= m_totalNoOfPages - 1) Then
             cmdGridNext.Enabled = False
             cmdGridLast.Enabled = False
         End If

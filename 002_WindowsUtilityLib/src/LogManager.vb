@@ -69,7 +69,8 @@ Public Class LogManager
             ' With no label the text is dropped. Unlike FormatTaskMessage, it is not written to
             ' the console.
             If (IsNothing(m_lblProgressReport) = False) Then
-                m_lblProgressReport.Text = value
+                ' The label is set on its form's thread, also when the tool's work runs on another.
+                m_lblProgressReport.Invoke(New System.Windows.Forms.MethodInvoker(Sub() m_lblProgressReport.Text = value))
             End If
         End Set
     End Property
@@ -230,7 +231,7 @@ Public Class LogManager
                     WriteLine(strTaskMessage)
                 Else
                     If (IsNothing(m_lblProgressReport) = False) Then
-                        m_lblProgressReport.Text = strTaskMessage
+                        m_lblProgressReport.Invoke(New System.Windows.Forms.MethodInvoker(Sub() m_lblProgressReport.Text = strTaskMessage))
                     End If
                 End If
             End If

@@ -57,10 +57,14 @@ Namespace Global.Scripting
     End Class
 
     Public Class TextStream
-        Private ReadOnly m_fileName As String
+        Private ReadOnly m_reader As StreamReader
 
         Friend Sub New(ByVal fileName As String)
-            m_fileName = fileName
+            m_reader = New StreamReader(fileName)
+        End Sub
+
+        Public Sub Close()
+            m_reader.Close()
         End Sub
     End Class
 

@@ -16,7 +16,8 @@ Public Class ExportWizardTests
         Dim appliance As String = Kit.UseAppliance("source36")
         Dim scratch As String = Path.Combine(Path.GetDirectoryName(appliance), "gui-export")
         Dim toolPath As String = Path.Combine(scratch, "kit")
-        Dim tempFolder As String = Path.Combine(scratch, "temp")
+        ' A folder name with a character that XML escapes.
+        Dim tempFolder As String = Path.Combine(scratch, "R&D")
         Kit.CopyFolder(Kit.KitPath, toolPath)
         Directory.CreateDirectory(tempFolder)
         File.Copy(GetType(ExportWizardTests).Assembly.Location, Path.Combine(toolPath, "bin", "Export.Tests.exe"))
@@ -29,6 +30,8 @@ Public Class ExportWizardTests
         Dim run = Kit.Run("mono", """" & Path.Combine(toolPath, "bin", "Export.Tests.exe") & """", Path.Combine(toolPath, "bin"))
 
         Assert.Contains("Export completed. Please check the status in the Log File.", run.Output)
+        ' Next closed the wizard, so the program ends with its last screen.
+        Assert.Contains("Wizard open: False", run.Output)
         Dim export36 As String = Path.Combine(tempFolder, "Export36")
         Assert.True(File.Exists(Path.Combine(export36, "Appliance", "Sites", "alpha.com", "info.xml")), run.Output)
         Assert.True(File.Exists(Path.Combine(export36, "Resellers", "acme", "Sites", "gamma.org", "info.xml")), run.Output)
@@ -45,6 +48,8 @@ Public Class ExportWizardTests
     ' message box as a user presses OK, and clicks Close once the export has finished.
     <STAThread()>
     Public Shared Sub Main(ByVal args As String())
+        ' The export runs on a thread of its own: the form's controls are its thread's alone.
+        Control.CheckForIllegalCrossThreadCalls = True
         Dim wizard As New GalneRen.frmExportWizard
         Dim exportForm As GalneRen.frmExportUtility = Nothing
         Dim started As Date = Now
@@ -59,12 +64,14 @@ Public Class ExportWizardTests
                                     Next
                                     If exportForm Is Nothing Then
                                         exportForm = Application.OpenForms.OfType(Of GalneRen.frmExportUtility)().FirstOrDefault()
-                                        If exportForm IsNot Nothing Then CType(exportForm.Controls.Find("cmdExport", True)(0), Button).PerformClick()
+                                        ' Clicked after this tick, so that later ticks close the click's message boxes.
+                                        If exportForm IsNot Nothing Then exportForm.BeginInvoke(New MethodInvoker(AddressOf CType(exportForm.Controls.Find("cmdExport", True)(0), Button).PerformClick))
                                         Return
                                     End If
                                     Dim progress As String = exportForm.Controls.Find("lblProgressMessage", True)(0).Text
                                     If progress.StartsWith("Export completed") AndAlso exportForm.Controls.Find("cmdExport", True)(0).Enabled Then
                                         Console.WriteLine(progress)
+                                        Console.WriteLine("Wizard open: " & Application.OpenForms.Cast(Of Form)().Contains(wizard))
                                         ticker.Stop()
                                         CType(exportForm.Controls.Find("cmdCancel", True)(0), Button).PerformClick()
                                     ElseIf progress.StartsWith("Export failed") OrElse Now > started.AddMinutes(2) Then
@@ -72,7 +79,8 @@ Public Class ExportWizardTests
                                         End
                                     End If
                                 End Sub
-        Application.Run(wizard)
+        wizard.Show()
+        Application.Run()
     End Sub
 
 End Class

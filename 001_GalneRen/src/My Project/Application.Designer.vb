@@ -1,8 +1,8 @@
 Namespace My
 
     ' The Application settings of the project: My.Application (MyType WindowsForms) opens the
-    ' export wizard, and the program ends when the wizard closes. The wizard only hides itself
-    ' while the selection and export screens are open.
+    ' export wizard, and the program ends when its last form closes: the wizard closes itself once
+    ' the selection or export screen is open.
     Partial Friend Class MyApplication
 
         <Global.System.Diagnostics.DebuggerStepThroughAttribute()> _
@@ -10,7 +10,7 @@ Namespace My
             MyBase.New(Global.Microsoft.VisualBasic.ApplicationServices.AuthenticationMode.Windows)
             Me.IsSingleInstance = False
             Me.EnableVisualStyles = False
-            Me.ShutdownStyle = Global.Microsoft.VisualBasic.ApplicationServices.ShutdownMode.AfterMainFormCloses
+            Me.ShutdownStyle = Global.Microsoft.VisualBasic.ApplicationServices.ShutdownMode.AfterAllFormsClose
         End Sub
 
         <Global.System.Diagnostics.DebuggerStepThroughAttribute()> _
