@@ -247,7 +247,8 @@ Public Class AccessDSNData
         m_NumThreads = AccessDSNEnginesJetIntList("Threads")
         m_MaxScanRows = AccessDSNEnginesJetIntList("MaxScanRows")
 
-        m_Driver = AccessDSNEnginesJetIntList(ACCESSDRIVER_KEY)
+        ' The driver is a value of the DSN key itself, where CreateAccessDSNInRegistry writes it.
+        m_Driver = AccessDSNList(ACCESSDRIVER_KEY)
         m_UserCommitSync = ConvertStringToBoolean(AccessDSNEnginesJetIntList("UserCommitSync"))
     End Sub
 

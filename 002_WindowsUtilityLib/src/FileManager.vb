@@ -8,7 +8,7 @@ Public Class FileManager
             objStreamWriter = New StreamWriter(filePath, True)
             objStreamWriter.WriteLine(data)
         Finally
-            objStreamWriter.Close()
+            If objStreamWriter IsNot Nothing Then objStreamWriter.Close()
             objStreamWriter = Nothing
         End Try
     End Sub
@@ -46,7 +46,7 @@ Public Class FileManager
             ReDim Preserve strArray(i - 2)
             Return strArray
         Finally
-            myStreamReader.Close()
+            If myStreamReader IsNot Nothing Then myStreamReader.Close()
             myStreamReader = Nothing
             strArray = Nothing
             i = 0
@@ -59,9 +59,8 @@ Public Class FileManager
     End Sub
 
     Public Shared Function GetFileListOfGivenExtension(ByVal extension As String, ByVal folderPath As String) As System.Array
-        ' A Static list lives for the whole process and is shared by the recursive calls. A later
-        ' call also returns files found by earlier calls.
-        Static arr_fileList As New ArrayList
+        ' Each call starts a list of its own; the subfolders add theirs to it.
+        Dim arr_fileList As New ArrayList
 
         'Get the files in an array from a FileInfo object.
         Dim subFolder As DirectoryInfo
@@ -81,7 +80,7 @@ Public Class FileManager
 
             'for each sub folder get recursively all the files with same extension.
             For Each subFolder In subFolders
-                GetFileListOfGivenExtension(extension, folderPath & "\" & subFolder.Name)
+                GetFileListOfGivenExtension(extension, folderPath & "\" & subFolder.Name, arr_fileList)
             Next subFolder
             Return arr_fileList.ToArray
         Finally

@@ -213,7 +213,7 @@ Public Class IISHelper
             If UCase(childDirEntry.SchemaClassName) = UCase("IISWebServer") Then
                 childDirEntry_M = New DirectoryEntry("IIS://" & Me.m_serverName & "/" & Me.m_IISServiceName & "/" & childDirEntry.Name)
                 If (childDirEntry_M.Properties("ServerComment").Value = Me.m_webSiteName) Then
-                    Dim Root As New DirectoryEntry("IIS://" & m_serverName & "/" & m_IISServiceName & "/" & childDirEntry.Name & "\Root")
+                    Dim Root As New DirectoryEntry("IIS://" & m_serverName & "/" & m_IISServiceName & "/" & childDirEntry.Name & "/Root")
                     For i As Long = 0 To Root.Properties("HttpErrors").Count - 1
                         Dim strCustomerRecord As String = Root.Properties("HttpErrors")(CInt(i)).ToString
                         ' Each HttpErrors entry is code,subcode,type,target, and only the text

@@ -236,6 +236,8 @@ Public Class LogManager
                 End If
             End If
         Finally
+            ' Left open only when a field read failed; the shared connection needs it closed.
+            If Not IsNothing(dtrGetTaskMessage) Then dtrGetTaskMessage.Close()
         End Try
         Return strTaskMessage
         'End: Format Task Message
@@ -452,7 +454,7 @@ Public Class LogManager
             'End:-----------------Write to text file
         Finally
             cmdOutputText = Nothing
-            drOutputText.Close()
+            If drOutputText IsNot Nothing Then drOutputText.Close()
             drOutputText = Nothing
 
             strOutputText = Nothing

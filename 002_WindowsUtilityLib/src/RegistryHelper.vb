@@ -58,7 +58,9 @@ Public Class RegistryHelper
 
   Public Sub SetRegistryKeyObject(ByVal keyPath As String)
     ' The key is opened writable even for reads, so reading needs write access. A missing key
-    ' raises RegistryKeyNotFound instead of leaving objRegKey Nothing.
+    ' raises RegistryKeyNotFound instead of leaving objRegKey Nothing. The key opened before is
+    ' closed first.
+    If Not IsNothing(objRegKey) Then objRegKey.Close()
     objRegKey = objRegBaseKey.OpenSubKey(keyPath, True)
     If IsNothing(objRegKey) Then
       Throw New RegistryHelperExceptions.RegistryKeyNotFound("RegistryKey Not Found")
@@ -177,14 +179,14 @@ Public Class RegistryHelper
 
   Public Sub CreateNewKey(ByVal keyPath As String, ByVal newKeyName As String)
     SetRegistryKeyObject(keyPath)
-    objRegKey.CreateSubKey(newKeyName)
+    objRegKey.CreateSubKey(newKeyName).Close()
 
   End Sub
 
   Public Sub CreateNameValuePair(ByVal keyPath As String, ByVal name As String, ByVal value As Object)
     SetRegistryKeyObject(keyPath)
-    ' The conversion is chosen by the runtime type of value, so a String is written unchanged as
-    ' REG_SZ.
+    ' The registry type follows the runtime type of value: a String is written as REG_SZ, an
+    ' Integer as REG_DWORD, a Byte array as REG_BINARY and a String array as REG_MULTI_SZ.
     objRegKey.SetValue(name, ConvertToRegistryDataTypeFromString(value))
   End Sub
 
@@ -201,12 +203,9 @@ Public Class RegistryHelper
   Private Function ConvertToRegistryDataTypeFromString(ByVal value As Object) As Object
     If Not IsNothing(value) Then
       Select Case value.GetType().ToString()
-        Case REG_BINARY
-          Return GetByteFromString(CStr(value))
-        Case REG_DWORD
-          Return GetDWORDFromString(CStr(value))
-        Case REG_MULTI_SZ
-          Return GetFormattedString(CStr(value))
+        Case REG_BINARY, REG_DWORD, REG_MULTI_SZ
+          ' Already of the type SetValue writes as that registry type.
+          Return value
       End Select
     End If
     Return value

@@ -47,7 +47,7 @@ Public Class StatusLogManager
                 strListOfResellers = lstList.Split(",")
             End If
         Finally
-            dtrResellerList.Close()
+            If dtrResellerList IsNot Nothing Then dtrResellerList.Close()
             dtrResellerList = Nothing
             cmdGetListOfResellers = Nothing
             'End: Get List of Resellers
@@ -104,9 +104,8 @@ Public Class StatusLogManager
         Try
             cmdStatusOfSite = New OleDbCommand(strCheckStatusQuery)
             cmdStatusOfSite.Connection = m_OleDbConn
-            ' Only the first matching row is checked. With no matching row the status reads as 0,
-            ' so the result is True.
-            statusOfSite = CType(cmdStatusOfSite.ExecuteScalar(), Integer)
+            ' Only the first matching row is checked. A domain with no row was not imported.
+            statusOfSite = CType(If(cmdStatusOfSite.ExecuteScalar(), enumSiteImportStatusFailure), Integer)
             If statusOfSite = enumSiteImportStatusFailure Then
                 blflag = False
             Else

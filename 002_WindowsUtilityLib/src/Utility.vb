@@ -107,12 +107,12 @@ Public Class Utility
   '-----------------------------------------------------------------------------------------
   Public Shared Function GetDateTimeStamp() As String
 
-    ' No part is zero-padded, so the stamp has no fixed width. For example, month 3 and day 7
-    ' give "37" after the year, and hour 9 and minute 5 give "95". Each part reads the clock
-    ' separately.
+    ' One reading of the clock, each part zero-padded: 9:05 on 7 March 2026 gives
+    ' "20260307_0905".
+    Dim stamp As DateTime = System.DateTime.Now
     Dim strYMD, strHM As String
-    strYMD = System.DateTime.Now.Year & "" & System.DateTime.Now.Month & "" & System.DateTime.Now.Day
-    strHM = System.DateTime.Now.Hour & "" & System.DateTime.Now.Minute
+    strYMD = stamp.ToString("yyyyMMdd")
+    strHM = stamp.ToString("HHmm")
     Return strYMD & "_" & strHM
   End Function
 
@@ -291,10 +291,8 @@ Public Class Utility
   ''' </remarks>
   '-----------------------------------------------------------------------------------------
   Public Shared Function GetToolPathForCLI() As String
-    ' This uses the working directory rather than the executable location. The CLI must
-    ' therefore be started with its current directory at or below the tool's "\bin" folder;
-    ' otherwise Substring throws, as in GetToolPathForUI.
-    Dim Path As String = Environment.CurrentDirectory
+    ' StartupPath is the folder holding the CLI executable, whatever the working directory.
+    Dim Path As String = System.Windows.Forms.Application.StartupPath
     Dim UltimatePath As String = Path.Substring(0, Path.LastIndexOf(IO.Path.DirectorySeparatorChar & "bin"))
     Return UltimatePath
 

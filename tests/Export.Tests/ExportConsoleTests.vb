@@ -121,6 +121,7 @@ Public Class ExportConsoleTests
         Assert.Contains(">alpha.com.|SOA|2024010101,3600,600,86400,3600<", zones)
         ' The metabase names the virtual directory's folder in other letter case than the registry.
         Assert.Contains(">\InetPub\wwwroot\docs<", File.ReadAllText(Path.Combine(sites, "alpha.com/Services/WebHosting_2.0.0/w3svc_2.0.0/vdlist.xml")))
+        Assert.Contains(">C:\WINDOWS\system32\odbcjt32.dll<", File.ReadAllText(Path.Combine(sites, "alpha.com/Services/WebHosting_2.0.0/odbc_2.0.0/odbcdsn.xml")))
 
         Dim beta As New Xml.XmlDocument
         beta.Load(Path.Combine(sites, "beta.net/Services/WebHosting_2.0.0/info.xml"))
@@ -179,6 +180,8 @@ Public Class ExportConsoleTests
         Dim syntax As String = "Invalid CommandLine Parameters." & Environment.NewLine & "The command syntax is > MinonexPro36ExportCLI -f"
         Assert.StartsWith(syntax, Kit.RunConsole("MinonexPro36ExportCLI.exe", "").Output)
         Assert.StartsWith(syntax, Kit.RunConsole("MinonexPro36ExportCLI.exe", "-x params.xml").Output)
+        ' Started from another folder, the console still finds its kit.
+        Assert.StartsWith(syntax, Kit.Run("mono", """" & Path.Combine(Kit.BinPath, "MinonexPro36ExportCLI.exe") & """", Scratch).Output)
         Dim missing As String = Path.Combine(Scratch, "missing.xml")
         Assert.Equal(missing & " File is not present" & Environment.NewLine & "Error Loading XML. Please check the XML" & Environment.NewLine,
                      Kit.RunConsole("MinonexPro36ExportCLI.exe", "-f """ & missing & """").Output)
