@@ -195,7 +195,7 @@ Public Class frmImportLog
             If sTableName = "Status" AndAlso lvwLog.SelectedItems(0).SubItems(3).Text.ToUpper = "FAILURE" Then
                 ' Opens the file only to check that it exists, so a missing output file is
                 ' reported by the catch below instead of by Notepad.
-                objFSO.OpenTextFile(lvwLog.SelectedItems(0).SubItems(4).Text, Scripting.IOMode.ForReading, False, Scripting.Tristate.TristateFalse)
+                objFSO.OpenTextFile(lvwLog.SelectedItems(0).SubItems(4).Text, Scripting.IOMode.ForReading, False, Scripting.Tristate.TristateFalse).Close()
                 ' The path is quoted so a path with spaces reaches Notepad as one argument; Wait
                 ' is False, so the form does not block while Notepad is open.
                 Shell("Notepad """ & lvwLog.SelectedItems(0).SubItems(4).Text & """", AppWinStyle.NormalFocus, False, -1)

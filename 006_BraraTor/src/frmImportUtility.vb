@@ -254,16 +254,22 @@ Public Class frmImportUtility
     End Function
 
     ''' <summary>
-    ''' Runs on importThread. The Finally block always shows the completion message and resets the
-    ''' UI, including after an error or an abort.
+    ''' Runs on importThread, so the form's controls are used through Invoke. The Finally block
+    ''' always shows the closing message and resets the UI, including after an error or an abort.
     ''' </summary>
     Private Sub ImportData()
         Dim Cur_Cursor As Cursor
+        Dim strUserId, strPwd As String
+        Dim strMessage As String = "Import completed. Please check the status in status log."
 
         Try
-            Cur_Cursor = Cursor
-            Cursor = Cursors.WaitCursor
-            Me.EnableDisableButtons(False)
+            Me.Invoke(New MethodInvoker(Sub()
+                                            Cur_Cursor = Cursor
+                                            Cursor = Cursors.WaitCursor
+                                            Me.EnableDisableButtons(False)
+                                            strUserId = txtUserId.Text
+                                            strPwd = txtPwd.Text
+                                        End Sub))
 
             Dim strDBPath As String = applicationPath & DATABASERELATIVEPATH
             m_objStatusLog = New StatusLogManager(strDBPath, Nothing)
@@ -271,25 +277,27 @@ Public Class frmImportUtility
             m_objImportLog.FlushLog()
             m_objStatusLog.FlushLog()
 
-            Dim objSIM As New ImportBusinessLib.ServerImportManager(folderPath, folderPath & "\MailUserFile.txt", txtUserId.Text, txtPwd.Text, applicationPath)
+            Dim objSIM As New ImportBusinessLib.ServerImportManager(folderPath, folderPath & "\MailUserFile.txt", strUserId, strPwd, applicationPath)
             objSIM.Import()
 
             'Generate Summary File
             If (FolderManager.IsFolderPresent(Utility.GetToolPathForUI() & "\Log History")) Then
                 m_objImportLog.WriteToTextFile()
             Else
-                MsgBox("The folder path for Log history does not exists.", vbCritical + vbOKOnly, MODULE_NAME)
+                Me.Invoke(New MethodInvoker(Sub() MsgBox("The folder path for Log history does not exists.", vbCritical + vbOKOnly, MODULE_NAME)))
             End If
 
         Catch ex As Threading.ThreadAbortException
-            cmdCancel.Text = "&Close"
+            Me.Invoke(New MethodInvoker(Sub() cmdCancel.Text = "&Close"))
 
         Catch ex As Exception
-            cmdCancel.Text = "&Close"
+            Me.Invoke(New MethodInvoker(Sub() cmdCancel.Text = "&Close"))
+            m_objImportLog.AddToLog(4352, False, ex.StackTrace)
+            strMessage = "Import failed. Please check the log files."
 
         Finally
-            MsgBox("Import completed. Please check the status in status log.", vbInformation + vbOKOnly, MODULE_NAME)
-            ResetUIAndObjects(Cur_Cursor, "Import completed. Please check the status in status log.", 100)
+            Me.Invoke(New MethodInvoker(Sub() MsgBox(strMessage, vbInformation + vbOKOnly, MODULE_NAME)))
+            ResetUIAndObjects(Cur_Cursor, strMessage, 100)
 
         End Try
     End Sub
@@ -328,11 +336,14 @@ Public Class frmImportUtility
         m_objStatusLog.CloseConnection()
 
 
-        Cursor = prevCursor
-        lblProgressMessage.Text = msg
-        Me.SetProgressPercent(progressPercent)
-        Application.DoEvents()
-        Me.EnableDisableButtons(True)
+        ' Called from importThread: the controls are changed on the form's thread.
+        Me.Invoke(New MethodInvoker(Sub()
+                                        Cursor = prevCursor
+                                        lblProgressMessage.Text = msg
+                                        Me.SetProgressPercent(progressPercent)
+                                        Application.DoEvents()
+                                        Me.EnableDisableButtons(True)
+                                    End Sub))
 
         ' This is reached from the Finally block in ImportData, which runs on importThread itself,
         ' so the thread is alive here. Abort then ends the calling thread, so this must stay the
@@ -419,8 +430,8 @@ Public Class frmImportUtility
     End Sub
 
     Private Sub cmdLogHistory_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdLogHistory.Click
-        ' Only .txt files count as log history.
-        Dim files() As String = IO.Directory.GetFiles(Utility.GetToolPathForUI() & "\Log History", "*.txt")
+        ' Only .txt files count as log history. A missing Log History folder holds none.
+        Dim files() As String = If(IO.Directory.Exists(Utility.GetToolPathForUI() & "\Log History"), IO.Directory.GetFiles(Utility.GetToolPathForUI() & "\Log History", "*.txt"), New String() {})
         If (files.Length = 0) Then
             MsgBox("No log file present at " & Utility.GetToolPathForUI() & "\Log History", vbInformation, MODULE_NAME)
         Else

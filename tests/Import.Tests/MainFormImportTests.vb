@@ -19,6 +19,7 @@ Public Class MainFormImportTests
         Dim run = Kit.Run("mono", """" & Path.Combine(toolPath, "bin", "Import.Tests.exe") & """ """ & scratch & """ Target-102", Path.Combine(toolPath, "bin"))
 
         Assert.Contains("Import completed. Please check the status in status log.", run.Output)
+        Assert.Contains("Log History answered without its folder", run.Output)
         Assert.True(File.Exists(Path.Combine(scratch, "Export36", "Command", "Import.bat")), run.Output)
         Dim rows As New List(Of String)
         Using connection As New SqliteConnection("Data Source=" & Path.Combine(toolPath, "Database", "MigrationLog.mdb"))
@@ -34,11 +35,16 @@ Public Class MainFormImportTests
 
     ' The GUI process of the test: opens the main form, fills in the import folder (args(0)) and
     ' the appliance admin (args(1)), clicks Import, closes each message box as a user presses
-    ' OK, and closes the form once the import has finished and the form is ready again.
+    ' OK, and once the import has finished and the form is ready again, clicks Log History with
+    ' the kit's Log History folder gone and closes the form after its message.
     <STAThread()>
     Public Shared Sub Main(ByVal args As String())
+        ' The import runs on a thread of its own: the form's controls are its thread's alone.
+        Control.CheckForIllegalCrossThreadCalls = True
         Dim form As New BraraTor.frmImportUtility
         Dim started As Date = Now
+        Dim boxesClosed As Integer
+        Dim historyClickedAt As Integer = -1
         Dim ticker As New Timer With {.Interval = 200}
         AddHandler form.Shown, Sub()
                                    ticker.Start()
@@ -50,10 +56,20 @@ Public Class MainFormImportTests
         AddHandler ticker.Tick, Sub()
                                     For Each box As Form In Application.OpenForms.Cast(Of Form)().Where(Function(f) f IsNot form).ToList()
                                         box.BeginInvoke(New MethodInvoker(AddressOf box.Close))
+                                        boxesClosed += 1
                                     Next
                                     Dim progress As String = form.Controls.Find("lblProgressMessage", True)(0).Text
-                                    If (progress.StartsWith("Import completed") AndAlso form.Controls.Find("cmdImport", True)(0).Enabled) OrElse Now > started.AddMinutes(2) Then
+                                    If Now > started.AddMinutes(2) Then
                                         Console.WriteLine(progress)
+                                        ticker.Stop()
+                                        form.Close()
+                                    ElseIf historyClickedAt < 0 AndAlso progress.StartsWith("Import completed") AndAlso form.Controls.Find("cmdImport", True)(0).Enabled Then
+                                        Console.WriteLine(progress)
+                                        Directory.Delete(Path.Combine(WindowsUtilityLib.Utility.GetToolPathForUI(), "Log History"), True)
+                                        historyClickedAt = boxesClosed
+                                        form.BeginInvoke(New MethodInvoker(AddressOf CType(form.Controls.Find("cmdLogHistory", True)(0), Button).PerformClick))
+                                    ElseIf historyClickedAt >= 0 AndAlso boxesClosed > historyClickedAt AndAlso Application.OpenForms.Count = 1 Then
+                                        Console.WriteLine("Log History answered without its folder")
                                         ticker.Stop()
                                         form.Close()
                                     End If
