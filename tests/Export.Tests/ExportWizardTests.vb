@@ -15,12 +15,10 @@ Public Class ExportWizardTests
     Public Sub ExportAllFromTheWizard()
         Dim appliance As String = Kit.UseAppliance("source36")
         Dim scratch As String = Path.Combine(Path.GetDirectoryName(appliance), "gui-export")
-        Dim toolPath As String = Path.Combine(scratch, "kit")
+        Dim toolPath As String = CopyKitWithThisTest(scratch)
         ' A folder name with a character that XML escapes.
         Dim tempFolder As String = Path.Combine(scratch, "R&D")
-        Kit.CopyFolder(Kit.KitPath, toolPath)
         Directory.CreateDirectory(tempFolder)
-        File.Copy(GetType(ExportWizardTests).Assembly.Location, Path.Combine(toolPath, "bin", "Export.Tests.exe"))
         File.Copy(Path.Combine(appliance, "Minonex_Data.xls"), Path.Combine(toolPath, "ExcelTemplates", "Minonex_Data.xls"), True)
         Dim paths As New XmlDocument
         paths.Load(Path.Combine(toolPath, "XMLTemplates", "MinonexPath.xml"))
@@ -43,9 +41,39 @@ Public Class ExportWizardTests
         End Using
     End Sub
 
+    ' The site selection on an appliance without sites has no page to move to.
+    <Fact>
+    Public Sub SiteSelectionWithoutSites()
+        Dim appliance As String = Kit.UseAppliance("source36")
+        Dim scratch As String = Path.Combine(Path.GetDirectoryName(appliance), "gui-nosites")
+        Dim toolPath As String = CopyKitWithThisTest(scratch)
+        Dim registry As String = Path.Combine(scratch, "registry")
+        Kit.CopyFolder(Path.Combine(appliance, "registry"), registry)
+        For Each site As String In Directory.GetDirectories(Path.Combine(registry, "LocalMachine/software/minonex/webppliance/domains"))
+            Directory.Delete(site, True)
+        Next
+        Environment.SetEnvironmentVariable("MONO_REGISTRY_PATH", registry)
+        Try
+            Dim run = Kit.Run("mono", """" & Path.Combine(toolPath, "bin", "Export.Tests.exe") & """ sites", Path.Combine(toolPath, "bin"))
+            Assert.Contains("Next page: False, last page: False", run.Output)
+        Finally
+            Environment.SetEnvironmentVariable("MONO_REGISTRY_PATH", Path.Combine(appliance, "registry"))
+        End Try
+    End Sub
+
+    ' A copy of the kit with this test assembly in its bin, to run as the GUI process (Main).
+    Private Shared Function CopyKitWithThisTest(ByVal scratch As String) As String
+        Dim toolPath As String = Path.Combine(scratch, "kit")
+        Kit.CopyFolder(Kit.KitPath, toolPath)
+        File.Copy(GetType(ExportWizardTests).Assembly.Location, Path.Combine(toolPath, "bin", "Export.Tests.exe"))
+        Return toolPath
+    End Function
+
     ' The GUI process of the test: opens the wizard, clicks Next with Export All chosen, clicks
     ' Export on the export screen (its temporary folder comes from MinonexPath.xml), closes each
-    ' message box as a user presses OK, and clicks Close once the export has finished.
+    ' message box as a user presses OK, and clicks Close once the export has finished. With an
+    ' argument it chooses Selected Sites instead and tells which page buttons the site selection
+    ' offers.
     <STAThread()>
     Public Shared Sub Main(ByVal args As String())
         ' The export runs on a thread of its own: the form's controls are its thread's alone.
@@ -56,9 +84,15 @@ Public Class ExportWizardTests
         Dim ticker As New Timer With {.Interval = 200}
         AddHandler wizard.Shown, Sub()
                                      ticker.Start()
+                                     CType(wizard.Controls.Find("optExportSelectedSites", True)(0), RadioButton).Checked = (args.Length > 0)
                                      CType(wizard.Controls.Find("cmdNext", True)(0), Button).PerformClick()
                                  End Sub
         AddHandler ticker.Tick, Sub()
+                                    Dim selection As Form = Application.OpenForms.OfType(Of GalneRen.frmSelection)().FirstOrDefault()
+                                    If selection IsNot Nothing Then
+                                        Console.WriteLine("Next page: " & selection.Controls.Find("cmdGridNext", True)(0).Enabled & ", last page: " & selection.Controls.Find("cmdGridLast", True)(0).Enabled)
+                                        End
+                                    End If
                                     For Each box As Form In Application.OpenForms.Cast(Of Form)().Where(Function(f) f IsNot wizard AndAlso TypeOf f IsNot GalneRen.frmExportUtility).ToList()
                                         box.BeginInvoke(New MethodInvoker(AddressOf box.Close))
                                     Next
