@@ -187,7 +187,7 @@ Public Class RegistryHelper
     SetRegistryKeyObject(keyPath)
     ' The registry type follows the runtime type of value: a String is written as REG_SZ, an
     ' Integer as REG_DWORD, a Byte array as REG_BINARY and a String array as REG_MULTI_SZ.
-    objRegKey.SetValue(name, ConvertToRegistryDataTypeFromString(value))
+    objRegKey.SetValue(name, value)
   End Sub
 
   Public Sub AddListOfNameValuePairsToKeyPath(ByVal keyPath As String, ByVal htNameValue As Hashtable)
@@ -200,52 +200,4 @@ Public Class RegistryHelper
     End While
   End Sub
 
-  Private Function ConvertToRegistryDataTypeFromString(ByVal value As Object) As Object
-    If Not IsNothing(value) Then
-      Select Case value.GetType().ToString()
-        Case REG_BINARY, REG_DWORD, REG_MULTI_SZ
-          ' Already of the type SetValue writes as that registry type.
-          Return value
-      End Select
-    End If
-    Return value
-  End Function
-
-  Private Function GetByteFromString(ByVal objstr As String) As Byte()
-    Dim i As Integer
-    Dim binaryTemp As Byte()
-    Dim arrStr As String()
-    Dim str As String = objstr
-    ' Expects hex byte texts separated by single spaces. Any empty item makes Byte.Parse throw
-    ' FormatException.
-    arrStr = str.Split(New Char() {" "c})
-    ReDim binaryTemp(arrStr.Length - 1)
-    For i = 0 To arrStr.Length - 1
-      binaryTemp(i) = Byte.Parse(arrStr(i), System.Globalization.NumberStyles.HexNumber)
-    Next
-    Return binaryTemp
-  End Function
-
-  Private Function GetDWORDFromString(ByVal objstr As String) As Integer
-    ' Parsed as hex, so "10" gives 16.
-    Return Integer.Parse(objstr, System.Globalization.NumberStyles.HexNumber)
-  End Function
-
-  Private Function GetFormattedString(ByVal str As String) As String
-    Dim j As Integer
-    Dim caStr As Char()
-    caStr = str.ToCharArray()
-    Dim sb As StringBuilder
-    sb = New StringBuilder("")
-    For i As Integer = 0 To caStr.Length - 1
-      ' Adds a space after every second character, so "abcde" gives "ab cd e".
-      j = i Mod 2
-      If j = 0 Then
-        sb.Append(caStr(i))
-      Else
-        sb.Append(caStr(i) & " ")
-      End If
-    Next
-    Return sb.ToString()
-  End Function
 End Class
