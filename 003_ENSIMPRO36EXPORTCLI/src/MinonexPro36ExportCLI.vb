@@ -48,10 +48,10 @@ Module MinonexPro36ExportCLI
             If args(0).ToUpper = "-F" Then
                 ' The helper is stored in the module field before Export so that a cancel can
                 ' remove partial output.
-                objExport36CLIHelper = New ExportCLIHelper(args(1).ToString(), PARAMETERTYPE.XMLFILE)
+                objExport36CLIHelper = New ExportCLIHelper(args(1), PARAMETERTYPE.XMLFILE)
                 objExport36CLIHelper.Export()
             ElseIf args(0).ToUpper = "-S" Then
-                objExport36CLIHelper = New ExportCLIHelper(args(1).ToString(), PARAMETERTYPE.XMLSTRING)
+                objExport36CLIHelper = New ExportCLIHelper(args(1), PARAMETERTYPE.XMLSTRING)
                 objExport36CLIHelper.Export()
             Else
                 WriteCommandSyntaxToConsole()
@@ -71,9 +71,9 @@ Module MinonexPro36ExportCLI
         Catch objCLIException As InvalidXMLStructureException
             Console.WriteLine(objCLIException.Message)
             ServerExportManager.m_objExportLog.AddToLog(4331, False, objCLIException.StackTrace, Nothing, Nothing)
-        Catch objCLIPHPException As NoSitesPresentForExportException
-            Console.WriteLine(objCLIPHPException.Message)
-            ServerExportManager.m_objExportLog.AddToLog(4331, False, objCLIPHPException.StackTrace, Nothing, Nothing)
+        Catch objNoSitesException As NoSitesPresentForExportException
+            Console.WriteLine(objNoSitesException.Message)
+            ServerExportManager.m_objExportLog.AddToLog(4331, False, objNoSitesException.StackTrace, Nothing, Nothing)
         Catch ex As Exception
             Console.WriteLine(ex.Message)
             ServerExportManager.m_objExportLog.AddToLog(4331, False, ex.StackTrace, Nothing, Nothing)
