@@ -229,7 +229,6 @@ Public Class frmExportUtility
 
     Private Sub Export36Data()
 
-        Dim bCompressWhileExport As Boolean = True
         Dim oCursor As Cursor
         Dim strMailUserFile As String
         Try
@@ -273,7 +272,6 @@ Public Class frmExportUtility
                 End If
             End If
             Dim sMessage As String
-            Dim xmlDoc As New XmlDocument
             sMessage = objExport36Data.CheckIfResellerInformationFilledInExcel
             ' Nothing means the reseller data is complete; any text is the reason to stop.
             If Not IsNothing(sMessage) Then

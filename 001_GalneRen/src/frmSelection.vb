@@ -248,9 +248,9 @@ Public Class frmSelection
         Dim c_lngCount As Long
         For Each checkedItem In lvwSites.CheckedItems
 
-            Me.m_arrCheckedItem(Me.m_currentPageNo, c_lngCount) = CInt(checkedItem.SubItems(3).Text)
-            Me.m_arrSiteName(Me.m_currentPageNo, c_lngCount) = checkedItem.SubItems(2).Text
-            Me.m_arrSiteOwner(Me.m_currentPageNo, c_lngCount) = checkedItem.SubItems(1).Text
+            Me.m_arrCheckedItem(Me.m_currentPageNo, c_lngCount) = CInt(checkedItem.SubItems(SRNumber).Text)
+            Me.m_arrSiteName(Me.m_currentPageNo, c_lngCount) = checkedItem.SubItems(SiteName).Text
+            Me.m_arrSiteOwner(Me.m_currentPageNo, c_lngCount) = checkedItem.SubItems(SiteOwnerName).Text
             c_lngCount = c_lngCount + 1
         Next
         For c_lngCount = c_lngCount To Me.m_arrCheckedItem.GetLength(1) - 1
@@ -301,7 +301,6 @@ Public Class frmSelection
                 SiteInfo = CType(Me.m_arrSiteOwnerData(nTotalRecordCounter), SiteOwnerData)
                 ' Stored as returned by GetListOfSites, not in display form.
                 Me.m_arrSiteOwner(nPageCounter, nCounter) = SiteInfo.ownerName
-                SiteInfo = CType(Me.m_arrSiteOwnerData(nTotalRecordCounter), SiteOwnerData)
                 Me.m_arrSiteName(nPageCounter, nCounter) = SiteInfo.siteName
                 nTotalRecordCounter = nTotalRecordCounter + 1
             Next
