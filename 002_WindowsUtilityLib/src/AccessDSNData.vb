@@ -379,11 +379,11 @@ Public Class AccessDSNData
         AccessDSNGenericProperties.Add("DBQ", Me.DBQ)
 
         'Description
-        If Not CBool(Me.Description.Trim() = "") Then
+        If Not Me.Description.Trim() = "" Then
             AccessDSNGenericProperties.Add("Description", Me.Description)
         End If
         'Driver
-        If Not CBool(Me.Driver = "") Then
+        If Not Me.Driver = "" Then
             AccessDSNGenericProperties.Add(ACCESSDRIVER_KEY, Me.Driver)
         End If
 
@@ -394,7 +394,7 @@ Public Class AccessDSNData
         'FIL
         AccessDSNGenericProperties.Add("FIL", Me.FIL)
         'PWD
-        If Not CBool(Me.PWD = "") Then
+        If Not Me.PWD = "" Then
             AccessDSNGenericProperties.Add("PWD", Me.PWD)
         End If
         'ReadOnly

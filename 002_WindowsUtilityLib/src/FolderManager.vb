@@ -123,8 +123,8 @@ Public Class FolderManager
     ''' then the folder itself.
     ''' </summary>
     Public Shared Function DeleteFolder(ByVal folderPath As String) As Boolean
-        Dim aFile As DirectoryInfo
-        Dim readMeFiles() As DirectoryInfo
+        Dim subFolder As DirectoryInfo
+        Dim subFolders() As DirectoryInfo
         Dim myDir As DirectoryInfo
         'Verify if the directory exists.
         Try
@@ -133,17 +133,17 @@ Public Class FolderManager
                 'first delete all files in folderpath.
                 DeleteAllFilesInFolder(folderPath)
                 'then delete the sub directory.
-                readMeFiles = myDir.GetDirectories
+                subFolders = myDir.GetDirectories
                 DeleteAllFilesInFolder(folderPath)
-                For Each aFile In readMeFiles
-                    DeleteFolder(aFile.FullName)
-                Next aFile
+                For Each subFolder In subFolders
+                    DeleteFolder(subFolder.FullName)
+                Next subFolder
                 myDir.Delete(True)
             End If
         Finally
             myDir = Nothing
-            readMeFiles = Nothing
-            aFile = Nothing
+            subFolders = Nothing
+            subFolder = Nothing
         End Try
     End Function
 
@@ -153,43 +153,43 @@ Public Class FolderManager
     Public Shared Function DeleteAllFilesInFolder(ByVal folderPath As String)
         ' if IO is Imported Namespace you can assign variable with its type
         Dim myDir As DirectoryInfo
-        Dim readMeFiles() As FileInfo
+        Dim files() As FileInfo
         Dim file As FileInfo
 
         Try
             myDir = New DirectoryInfo(folderPath)
 
             'For Delete
-            readMeFiles = myDir.GetFiles()
-            For Each file In readMeFiles
+            files = myDir.GetFiles()
+            For Each file In files
                 FileManager.DeleteFile(file.FullName)
             Next file
         Finally
             myDir = Nothing
-            readMeFiles = Nothing
+            files = Nothing
             file = Nothing
         End Try
     End Function
 
     Public Shared Function GetListOfSubDirectoryNames(ByVal folderPath As String) As String()
         Dim myDir As DirectoryInfo
-        Dim readMeFiles() As DirectoryInfo
-        Dim file As DirectoryInfo
+        Dim subFolders() As DirectoryInfo
+        Dim subFolder As DirectoryInfo
         Try
             myDir = New DirectoryInfo(folderPath)
-            readMeFiles = myDir.GetDirectories()
+            subFolders = myDir.GetDirectories()
             ' For a folder with no subfolders the upper bound is -1, which gives an empty array.
-            Dim arr_listOfSubDirectoryNames(readMeFiles.Length - 1) As String
+            Dim arr_listOfSubDirectoryNames(subFolders.Length - 1) As String
             Dim i As Integer
-            For Each file In readMeFiles
-                arr_listOfSubDirectoryNames(i) = file.Name
+            For Each subFolder In subFolders
+                arr_listOfSubDirectoryNames(i) = subFolder.Name
                 i += 1
-            Next file
+            Next subFolder
             Return arr_listOfSubDirectoryNames
         Finally
             myDir = Nothing
-            readMeFiles = Nothing
-            file = Nothing
+            subFolders = Nothing
+            subFolder = Nothing
         End Try
     End Function
 

@@ -78,11 +78,11 @@ Public Class IISHelper
 
     Public Function GetFTPPort() As Long
         Dim arrInfo(2) As String
-        Dim strTest As String
+        Dim strServerBindings As String
         ' ServerBindings text has the form IP:Port:HostHeader, so element 1 is the port. For
         ' example ":21:" gives 21.
-        strTest = m_WebServer.Properties("ServerBindings").Value.ToString
-        arrInfo = strTest.Split(CChar(":"))
+        strServerBindings = m_WebServer.Properties("ServerBindings").Value.ToString
+        arrInfo = strServerBindings.Split(CChar(":"))
         Return CLng(arrInfo(1))
     End Function
 
@@ -196,7 +196,6 @@ Public Class IISHelper
         Finally
             webServer = Nothing
             childDirEntry_M = Nothing
-            childDirEntry_M = Nothing
         End Try
     End Function
 
@@ -215,12 +214,12 @@ Public Class IISHelper
                 If (childDirEntry_M.Properties("ServerComment").Value = Me.m_webSiteName) Then
                     Dim Root As New DirectoryEntry("IIS://" & m_serverName & "/" & m_IISServiceName & "/" & childDirEntry.Name & "/Root")
                     For i As Long = 0 To Root.Properties("HttpErrors").Count - 1
-                        Dim strCustomerRecord As String = Root.Properties("HttpErrors")(CInt(i)).ToString
+                        Dim strCustomErrorRecord As String = Root.Properties("HttpErrors")(CInt(i)).ToString
                         ' Each HttpErrors entry is code,subcode,type,target, and only the text
                         ' after the last comma is kept. For example "404,*,FILE,c:\errors\404.htm"
                         ' gives "c:\errors\404.htm".
-                        Dim strCustomerFileName As String = strCustomerRecord.Substring(strCustomerRecord.LastIndexOf(",") + 1)
-                        arr_CustomErrorList.Add(strCustomerFileName)
+                        Dim strCustomErrorFileName As String = strCustomErrorRecord.Substring(strCustomErrorRecord.LastIndexOf(",") + 1)
+                        arr_CustomErrorList.Add(strCustomErrorFileName)
                     Next
                     Exit For
                 End If
@@ -263,8 +262,7 @@ Public Class IISHelper
                 childDirEntry_M = New DirectoryEntry("IIS://" & Me.m_serverName & "/" & Me.m_IISServiceName & "/" & childDirEntry.Name)
                 If (childDirEntry_M.Properties("ServerComment").Value = Me.m_webSiteName) Then
                     'get sslport
-                    Dim strSSLportString As String = CStr(childDirEntry_M.Properties("SecureBindings").Value)
-                    Return strSSLportString
+                    Return CStr(childDirEntry_M.Properties("SecureBindings").Value)
                 End If
             End If
             childDirEntry_M = Nothing
@@ -301,7 +299,7 @@ Public Class IISHelper
             If UCase(childDirEntry.SchemaClassName) = UCase("IISWebServer") Then
                 childDirEntry_M = New DirectoryEntry("IIS://" & Me.m_serverName & "/" & Me.m_IISServiceName & "/" & childDirEntry.Name)
                 If (childDirEntry_M.Properties("ServerComment").Value = Me.m_webSiteName) Then
-                    childDirEntry_M.Properties("SecureBindings").Value = CStr(value)
+                    childDirEntry_M.Properties("SecureBindings").Value = value
                     childDirEntry_M.CommitChanges()
                     childDirEntry_M.RefreshCache()
                     Exit For

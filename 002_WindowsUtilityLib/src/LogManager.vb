@@ -84,12 +84,10 @@ Public Class LogManager
     Public Function AddToLog(ByVal p_TaskId As Integer, Optional ByVal p_TaskStatus As Boolean = True, Optional ByRef p_StackTrace As String = Nothing, _
                              Optional ByVal domainName As String = Nothing, Optional ByVal resellerName As String = Nothing) As Integer
         'Start:-----------------Add To Log
-        Dim returnValue As Integer
 
         'Call AddToLogfile 
-        returnValue = AddToLogfile(m_TableName, p_TaskId, p_StackTrace, p_TaskStatus, domainName, resellerName)
         ' The stack trace is passed on by value, so the caller's string keeps its line breaks.
-        Return returnValue
+        Return AddToLogfile(m_TableName, p_TaskId, p_StackTrace, p_TaskStatus, domainName, resellerName)
 
         'End:-----------------Add To Log
 

@@ -148,24 +148,24 @@ Public Class RegistryHelper
 
   Private Function ConvertStringArrayToString(ByVal value As Object) As String
     Dim i As Integer
-    Dim objArr As StringBuilder
-    objArr = New StringBuilder("")
+    Dim sbResult As StringBuilder
+    sbResult = New StringBuilder("")
     For i = 0 To CInt(value.Length - 1)
       ' Each element is followed by a space, including the last, so {"a","b"} gives "a b ".
-      objArr.Append(value(i) + " ")
+      sbResult.Append(value(i) + " ")
     Next
-    Return objArr.ToString
+    Return sbResult.ToString
   End Function
 
   Private Function ConvertBinaryToString(ByVal value As Object) As String
     Dim i As Integer
-    Dim objArr As StringBuilder
-    objArr = New StringBuilder("")
+    Dim sbResult As StringBuilder
+    sbResult = New StringBuilder("")
     For i = 0 To CInt(value.Length - 1)
       ' Hex does not pad, so bytes 10 and 255 give "A FF ".
-      objArr.Append(Hex((Convert.ToInt32(value(i)))) & " ")
+      sbResult.Append(Hex((Convert.ToInt32(value(i)))) & " ")
     Next
-    Return objArr.ToString
+    Return sbResult.ToString
   End Function
 
   Private Function ConvertDWordToString(ByVal value As Object) As String

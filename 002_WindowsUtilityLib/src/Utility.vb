@@ -231,12 +231,10 @@ Public Class Utility
               Case 2
                 Return "Windows 2003"
             End Select
-            Exit Select
           ' NT versions are told apart by major number, so major 6 and above return "Unknown".
           Case Else
             Return "Unknown"
         End Select
-        Exit Select
     End Select
   End Function
 
@@ -265,8 +263,7 @@ Public Class Utility
     ' The search is case-sensitive and takes the last "\bin", so "C:\Tool\bin\Debug" gives
     ' "C:\Tool". If "\bin" is absent, LastIndexOf yields -1 and Substring throws
     ' ArgumentOutOfRangeException.
-    Dim UltimatePath As String = Path.Substring(0, Path.LastIndexOf(IO.Path.DirectorySeparatorChar & "bin"))
-    Return UltimatePath
+    Return Path.Substring(0, Path.LastIndexOf(IO.Path.DirectorySeparatorChar & "bin"))
   End Function
 
   '-----------------------------------------------------------------------------------------
@@ -293,8 +290,7 @@ Public Class Utility
   Public Shared Function GetToolPathForCLI() As String
     ' StartupPath is the folder holding the CLI executable, whatever the working directory.
     Dim Path As String = System.Windows.Forms.Application.StartupPath
-    Dim UltimatePath As String = Path.Substring(0, Path.LastIndexOf(IO.Path.DirectorySeparatorChar & "bin"))
-    Return UltimatePath
+    Return Path.Substring(0, Path.LastIndexOf(IO.Path.DirectorySeparatorChar & "bin"))
 
   End Function
 
@@ -320,13 +316,13 @@ Public Class Utility
   Public Shared Sub CheckIfSpaceAvailableOnDrive(ByVal p_SourceDriveName As String)
     ' The limit is 10^9 bytes, about 0.93 GiB, not 1 GiB.
     Const MIN_DISK_SPACE As Integer = 1000000000
-    Dim m_File As FileSystemObject = New FileSystemObject()
+    Dim objFSO As FileSystemObject = New FileSystemObject()
     Try
 
       ' GetDriveName reduces a full path to its drive part, for example "D:\Export\Data" to
       ' "D:". Errors from GetDrive for a missing or unready drive come up as COM exceptions, not
       ' as InvalidDriveInfoException.
-      Dim objDrive As Drive = m_File.GetDrive(m_File.GetDriveName(p_SourceDriveName))
+      Dim objDrive As Drive = objFSO.GetDrive(objFSO.GetDriveName(p_SourceDriveName))
       If (objDrive.FreeSpace < MIN_DISK_SPACE) Then
         ' A normal return means the drive has at least the limit free.
         Throw New UtilityExceptions.InvalidDriveInfoException("Free space on the given path should be " & MIN_DISK_SPACE & " bytes aganist actual free space of " & objDrive.FreeSpace & " bytes.")
@@ -335,7 +331,7 @@ Public Class Utility
     Finally
       ' This clears the reference only; the COM object is freed when its runtime callable
       ' wrapper is collected.
-      m_File = Nothing
+      objFSO = Nothing
     End Try
 
   End Sub
