@@ -26,8 +26,6 @@ Public Class ApplianceImportManager
     Public Shared Function IsApplianceAdminValid(ByVal UserId As String, ByVal P_pwd As String) As Boolean
         Dim obj As System.Object = Nothing
         Try
-            Dim retValue As Boolean = True
-            Dim ServerName As String = Utility.GetServerName()
             obj = GetObject("WinNT://" & System.Environment.MachineName & "/" & UserId & ",user")
             obj.changepassword(P_pwd, P_pwd)
             obj.setinfo()
@@ -100,11 +98,9 @@ Public Class ApplianceImportManager
     End Function
 
     Private Function GetApplianceSiteMigrationXMLPath() As String
-        Dim path As String
         ServerImportManager.m_objImportLog.AddToLog(3036, True)
         ServerImportManager.m_objImportLog.AddToLog(3038, True)
-        path = m_RootOfImportFolder & SITEMIGRATIONXMLRELATIVEPATH
-        Return path
+        Return m_RootOfImportFolder & SITEMIGRATIONXMLRELATIVEPATH
     End Function
 
     Private Function UpdateAllSiteDataAndGenerateCommands()
@@ -150,7 +146,7 @@ Public Class ApplianceImportManager
                     siteOjb = Nothing
 
                 Else
-                    ServerImportManager.m_objStatusLog.AddToStatusLog(importresults.error, site, "Site " + site + " already present.", ebaexceptiontype.error)
+                    ServerImportManager.m_objStatusLog.AddToStatusLog(LogManager.StatusFor.Site, site, "Site " + site + " already present.", ebaexceptiontype.error)
                 End If
                 'Add all the user into the site
                 If Not (m_MailUserFile Is Nothing) Then
@@ -186,13 +182,12 @@ Public Class ApplianceImportManager
     Public Function GetPoolID() As Integer
         ServerImportManager.m_objImportLog.AddToLog(3052, True)
         ServerImportManager.m_objImportLog.AddToLog(3054, True)
-        Return 1
+        Return m_PoolID
     End Function
 
     Public ReadOnly Property GetSharedPoolName() As String
         Get
-            Dim poolName As String = "SHARED_POOL_" & Utility.GetServerName()
-            Return poolName
+            Return "SHARED_POOL_" & Utility.GetServerName()
         End Get
     End Property
 
@@ -392,7 +387,7 @@ Public Class ImportBase
         ServerImportManager.m_objImportLog.AddToLog(3020, True)
         FileManager.AppendToFile(Command, CommandFileFQName)
         LogFileName = GetLogFileName(domainName)
-        ServerImportManager.m_objStatusLog.AddToStatusLog(importresults.pass, domainName, "Importing site " & domainName, ebaexceptiontype.informed, LogFileName)
+        ServerImportManager.m_objStatusLog.AddToStatusLog(LogManager.StatusFor.Site, domainName, "Importing site " & domainName, ebaexceptiontype.informed, LogFileName)
         ServerImportManager.m_objImportLog.AddToLog(3022, True)
     End Function
 
@@ -430,15 +425,6 @@ Public Class ImportBase
 #End Region
 
 End Class
-
-''' <summary>
-''' The kind of the Status row an appliance site writes (LogManager.StatusFor.Site), whether the
-''' site is imported (pass) or left out (error).
-''' </summary>
-Public Enum importresults
-    pass = LogManager.StatusFor.Site
-    [error] = LogManager.StatusFor.Site
-End Enum
 
 ''' <summary>
 ''' The Status of a row as ImportStatusHelper reads it back: informed is in progress (the command

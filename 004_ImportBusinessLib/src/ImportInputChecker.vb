@@ -49,7 +49,6 @@ Public Class ImportInputChecker
     End Sub
 
     Public Function ValidateMailUserFile(ByVal FilePath As String)
-        Dim FileUtil As New FileManager
         Dim strLine As String
         Dim LineNumber As Integer = 1
 

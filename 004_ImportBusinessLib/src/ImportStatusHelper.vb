@@ -43,18 +43,18 @@ Public Class ImportStatusHelper
         objEPW40Helper = New EPW40DataReader
         Dim strSQL As New StringBuilder
 
-        Dim allResellerList As String() = objStatusLog.GetListOfResellersOrSites(0)
+        Dim allResellerList As String() = objStatusLog.GetListOfResellersOrSites(LogManager.StatusFor.Reseller)
         ' A Nothing list means there is nothing of that kind to check, and that kind is skipped.
         If False = IsNothing(allResellerList) Then
             PopulateResellerInsertStatements(objStatusLog, allResellerList, strSQL)
         End If
 
-        Dim allSiteList As String() = objStatusLog.GetListOfResellersOrSites(1)
+        Dim allSiteList As String() = objStatusLog.GetListOfResellersOrSites(LogManager.StatusFor.Site)
         If False = IsNothing(allSiteList) Then
             PopulateSiteInsertStatements(objStatusLog, allSiteList, strSQL)
         End If
 
-        Dim allUserList As String() = objStatusLog.GetListOfResellersOrSites(2)
+        Dim allUserList As String() = objStatusLog.GetListOfResellersOrSites(LogManager.StatusFor.User)
         If False = IsNothing(allUserList) Then
             PopulateUserInsertStatements(objStatusLog, allUserList, strSQL)
         End If

@@ -56,22 +56,22 @@ Public Class ResellerCollectionManager
             'Remove Urchin Property if not installed
             Dim reseller As String
             Dim DirRes As String = m_RootOfImportFolder & RESELLERXMLRELATIVEFOLDERPATH
-            Dim ResellerxmlfqfilenPath As String
+            Dim resellerXMLFileName As String
             For Each reseller In resellerList
-                ResellerxmlfqfilenPath = "Update_" & reseller & ".xml"
-                RemoveUrchinProperty(DirRes & "\" & ResellerxmlfqfilenPath)
-                ResellerxmlfqfilenPath = "Adjust_" & reseller & ".xml"
-                RemoveUrchinProperty(DirRes & "\" & ResellerxmlfqfilenPath)
+                resellerXMLFileName = "Update_" & reseller & ".xml"
+                RemoveUrchinProperty(DirRes & "\" & resellerXMLFileName)
+                resellerXMLFileName = "Adjust_" & reseller & ".xml"
+                RemoveUrchinProperty(DirRes & "\" & resellerXMLFileName)
             Next
         End Try
     End Function
     Private Function RemoveUrchinProperty(ByVal resellerXML_FQN As String)
         Dim xmlDoc As New XmlDocument
         xmlDoc.Load(resellerXML_FQN)
-        Dim nodelist As XmlNode
-        nodelist = xmlDoc.SelectSingleNode("reseller/service/property[@quota='Number of Installations of urchin']")
+        Dim urchinNode As XmlNode
+        urchinNode = xmlDoc.SelectSingleNode("reseller/service/property[@quota='Number of Installations of urchin']")
         ' A second run finds the property already removed by the first.
-        If Not IsNothing(nodelist) Then xmlDoc.SelectSingleNode("reseller/service").RemoveChild(nodelist)
+        If Not IsNothing(urchinNode) Then xmlDoc.SelectSingleNode("reseller/service").RemoveChild(urchinNode)
         xmlDoc.Save(resellerXML_FQN)
         xmlDoc = Nothing
     End Function
@@ -125,23 +125,21 @@ Public Class ResellerCollectionManager
                 resellerName = resellerList(indexResellerList)
 
                 logFileFQName = GetLogFileFQN(resellerName)
-                ServerImportManager.m_objStatusLog.AddToStatusLog(0, resellerDomainName, "Importing reseller " & resellerName, 2, logFileFQName)
+                ServerImportManager.m_objStatusLog.AddToStatusLog(LogManager.StatusFor.Reseller, resellerDomainName, "Importing reseller " & resellerName, ebaexceptiontype.informed, logFileFQName)
 
             Else
-                ServerImportManager.m_objStatusLog.AddToStatusLog(0, resellerDomainName, "Reseller " & resellerList(indexResellerList) & " already present.", 3, "")
+                ServerImportManager.m_objStatusLog.AddToStatusLog(LogManager.StatusFor.Reseller, resellerDomainName, "Reseller " & resellerList(indexResellerList) & " already present.", ebaexceptiontype.error, "")
             End If
         Next
     End Function
     Private Function GetDisableResellerCommand(ByVal resellerCmd_FQN As String, ByVal ResellerMigrationXML_FQName As String) As String
         'Read Reseller short name from the reseller migration XML
-        Dim cmd As String
         Dim ResellerDoc As New XmlDocument
         ResellerDoc.Load(ResellerMigrationXML_FQName)
 
         Dim resellerShortname As String
         resellerShortname = ResellerDoc.SelectSingleNode("reseller/generalinfo/property[@name='ShortName']").InnerText
-        cmd = "cscript.exe " & """" & resellerCmd_FQN & """" & " --shortname=" & EscapeBatchArgument(resellerShortname)
-        Return cmd
+        Return "cscript.exe " & """" & resellerCmd_FQN & """" & " --shortname=" & EscapeBatchArgument(resellerShortname)
 
     End Function
     Private Shared Function EscapeBatchArgument(ByVal value As String) As String
@@ -195,9 +193,7 @@ Public Class ResellerCollectionManager
         Return returnedVal
     End Function
     Private Function GetLogFileFQN(ByVal ResellerName As String) As String
-        Dim logFileFQName As String
-        logFileFQName = m_RootOfImportFolder & ImportLogFolderRelativePath & "\" & "AddReseller_" & ResellerName & ".txt"
-        Return logFileFQName
+        Return m_RootOfImportFolder & ImportLogFolderRelativePath & "\" & "AddReseller_" & ResellerName & ".txt"
     End Function
     Private Function GetAddCommandForReseller(ByVal UserId As String, ByVal Password As String, ByVal ResellerMigrationXML_FQName As String, ByVal ResellerName As String) As String
         ServerImportManager.m_objImportLog.AddToLog(3072, True, Nothing, Nothing, ResellerName)
@@ -219,15 +215,15 @@ Public Class ResellerCollectionManager
         ServerImportManager.m_objImportLog.AddToLog(3072, True, Nothing, Nothing, ResellerName)
 
         Dim EPW40_CLICMD_FQN As String
-        Dim CommandForAddingReseller As New Text.StringBuilder("")
+        Dim CommandForUpdatingReseller As New Text.StringBuilder("")
 
         EPW40_CLICMD_FQN = EPW40DataReader.GetEPW40CLIPath & "\" & "updateobj.exe"
 
-        CommandForAddingReseller.Append("Call " & ImportBase.QuoteForBatch(EPW40_CLICMD_FQN) & " -t reseller -f " & ImportBase.QuoteForBatch(ResellerMigrationXML_FQName) & _
+        CommandForUpdatingReseller.Append("Call " & ImportBase.QuoteForBatch(EPW40_CLICMD_FQN) & " -t reseller -f " & ImportBase.QuoteForBatch(ResellerMigrationXML_FQName) & _
                                         " -u " & ImportBase.QuoteForBatch(UserId) & " -p " & ImportBase.QuoteForBatch(Password) & " > " & ImportBase.QuoteForBatch(m_RootOfImportFolder & ImportLogFolderRelativePath & "\" & stdOutFileName))
         ServerImportManager.m_objImportLog.AddToLog(3074, True, Nothing, Nothing, ResellerName)
 
-        Return CommandForAddingReseller.ToString()
+        Return CommandForUpdatingReseller.ToString()
 
     End Function
     Private Function AppendToCommandBatchFile(ByVal Command As String, ByVal CommandFileFQName As String)
@@ -258,13 +254,12 @@ Public Class ResellerCollectionManager
         ServerImportManager.m_objImportLog.AddToLog(3084, True, Nothing, Nothing, ResellerName)
 
         Dim ResellerDoc As New XmlDocument
-        Dim shortnameID, UserName, userID As String
+        Dim shortnameID, UserName As String
         If FileManager.IsFilePresent(m_RootOfImportFolder & RESELLERXMLRELATIVEFOLDERPATH & "\" & ResellerName & ".xml") Then
             ResellerDoc.Load(m_RootOfImportFolder & "\\Resellers\Reseller Migration XMLs\" & ResellerName & ".xml")
             shortnameID = ResellerDoc.DocumentElement.SelectSingleNode("generalinfo/property[@name='ShortName']").InnerText
             UserName = ResellerDoc.DocumentElement.SelectSingleNode("admin/property[@name='UserName']").InnerText
-            userID = UserName & "@" & shortnameID
-            Reseller_UserID = userID
+            Reseller_UserID = UserName & "@" & shortnameID
             Reseller_Password = ResellerDoc.DocumentElement.SelectSingleNode("admin/property[@name='Password']").InnerText
         Else
             Throw New Exception("Reseller " & ResellerName & " not present in folder path " & m_RootOfImportFolder & RESELLERXMLRELATIVEFOLDERPATH & ".")

@@ -78,10 +78,8 @@ Public Class ResellerImportManager
             If objEPW40Data.ifSiteExists(SubscriptionName) = False Then
                 SiteFolderPath = SitePath & "\" & SubscriptionName
                 Dim SiteImporter As New SiteImportManager(SiteFolderPath, m_resellerName, POOLID, strSharedPoolName)
-                Dim returnValOfUpdateSiteInfo As Boolean
-                returnValOfUpdateSiteInfo = SiteImporter.UpdateSiteInfo()
 
-                If returnValOfUpdateSiteInfo = True Then
+                If SiteImporter.UpdateSiteInfo() = True Then
                     SiteCommand = Me.GetCommandForImportSite((GetResellerSiteMigrationXMLPath() & "\") + SiteImporter.DomainName + ".xml", SiteImporter.DomainName)
 
                     'AppendToCommandBatchFile is not checked if Command is successful.
@@ -90,7 +88,7 @@ Public Class ResellerImportManager
                 End If
 
             Else
-                ServerImportManager.m_objStatusLog.AddToStatusLog(1, SubscriptionName, "Site " & SubscriptionName & " already present.", 3, "")
+                ServerImportManager.m_objStatusLog.AddToStatusLog(LogManager.StatusFor.Site, SubscriptionName, "Site " & SubscriptionName & " already present.", ebaexceptiontype.error, "")
             End If
 
 
@@ -151,6 +149,6 @@ Public Class ResellerImportManager
         resellerDomain = GetResellerDomainName(m_RootOfImportFolder, m_resellerName)
         ServerImportManager.m_objImportLog.AddToLog(3202, True, Nothing, Nothing, m_resellerName)
 
-        Return CInt(objEPW40Data.GetPoolId(resellerDomain))
+        Return objEPW40Data.GetPoolId(resellerDomain)
     End Function
 End Class

@@ -29,7 +29,7 @@ Public Class ServerImportManager
         m_applianceUserId = applianceUserId
         m_appliancePwd = applianceUserPwd
         m_toolpath = toolpath
-        m_ShowTruncateUserWindowMessage = 0
+        m_ShowTruncateUserWindowMessage = TruncateUsernameMessage.BTNCLICK.Yes
     End Sub
 
     Public Function Import()
@@ -104,16 +104,16 @@ Public Class ServerImportManager
     End Function
 
     Public Sub CreateMigrationRegistrykey()
-        Dim objPlanNode As RegistryHelper
-        objPlanNode = New RegistryHelper(RegistryHelper.BaseKeyReference.HKEY_LOCAL_MACHINE)
-        objPlanNode.CreateNameValuePair("SOFTWARE\Minonex\WEBppliance", "Migration", "1")
+        Dim objRegHelper As RegistryHelper
+        objRegHelper = New RegistryHelper(RegistryHelper.BaseKeyReference.HKEY_LOCAL_MACHINE)
+        objRegHelper.CreateNameValuePair("SOFTWARE\Minonex\WEBppliance", "Migration", "1")
     End Sub
 
     Public Sub DeleteMigrationRegistrykey()
-        Dim objPlanNode As RegistryHelper
+        Dim objRegHelper As RegistryHelper
 
-        objPlanNode = New RegistryHelper(RegistryHelper.BaseKeyReference.HKEY_LOCAL_MACHINE)
-        objPlanNode.Deletevalue("SOFTWARE\Minonex\WEBppliance", "Migration")
+        objRegHelper = New RegistryHelper(RegistryHelper.BaseKeyReference.HKEY_LOCAL_MACHINE)
+        objRegHelper.Deletevalue("SOFTWARE\Minonex\WEBppliance", "Migration")
     End Sub
 
     Private Function ImportSSLCertificates(ByVal applianceManager As ApplianceImportManager, ByVal resellerManager As ResellerCollectionManager)
@@ -205,7 +205,7 @@ Public Class ServerImportManager
                 accessFlags = CInt(node("AccessFlags").InnerText)
                 objIISHelper.SetSSLAccessFlagsProperty(accessFlags)
                 Dim sslPort As String
-                sslPort = CStr(node("SSLPort").InnerText)
+                sslPort = node("SSLPort").InnerText
                 objIISHelper.SetSSLPort(sslPort)
             End If
         Next
@@ -213,11 +213,11 @@ Public Class ServerImportManager
     End Function
 
     Private Function IsKeyPresentMinonexMigrationTool() As Boolean
-        Dim objPlanNode As New RegistryHelper(RegistryHelper.BaseKeyReference.HKEY_LOCAL_MACHINE)
+        Dim objRegHelper As New RegistryHelper(RegistryHelper.BaseKeyReference.HKEY_LOCAL_MACHINE)
         Try
             ' The key counts as present unless opening it raises RegistryKeyNotFound. Other errors
             ' reach Import's outer Catch.
-            objPlanNode.SetRegistryKeyObject("SOFTWARE\Minonex\WEBppliance\MinonexMigrationTool")
+            objRegHelper.SetRegistryKeyObject("SOFTWARE\Minonex\WEBppliance\MinonexMigrationTool")
         Catch ex As RegistryHelperExceptions.RegistryKeyNotFound
             Return False
         End Try

@@ -81,15 +81,12 @@ Public Class SiteImportManager
         'MinonexProImportExceptionList.DomainNameNotFound 
         m_objImportLog.AddToLog(3096)
         Dim infoXMLFilenameDomainName As Object = m_RootFolderForImport & WEBINFOXML_FQN
-        Dim returnValue As String
         If IsFilePresent(infoXMLFilenameDomainName) Then
 
             Dim xmlNameDoc As New XmlDocument
             xmlNameDoc.Load(infoXMLFilenameDomainName)
             ' Uses the trimmed text of SiteData/Name under the root element.
-            returnValue = xmlNameDoc.DocumentElement.SelectSingleNode("SiteData/Name").InnerText
-
-            Return returnValue.Trim
+            Return xmlNameDoc.DocumentElement.SelectSingleNode("SiteData/Name").InnerText.Trim
 
         Else       'No data from any XML file 
 
@@ -486,14 +483,14 @@ Public Class SiteImportManager
         If IsFilePresent(m_RootFolderForImport & WEBINFOXML_FQN) Then
 
             Dim infoxml As XmlDocument
-            Dim newPoolId As XmlNode
+            Dim poolIdNode As XmlNode
             infoxml = New XmlDocument
             infoxml.Load(m_RootFolderForImport & WEBINFOXML_FQN)
 
-            newPoolId = infoxml.DocumentElement.SelectSingleNode("Services/VirtualService/PoolID")
+            poolIdNode = infoxml.DocumentElement.SelectSingleNode("Services/VirtualService/PoolID")
             ' m_PoolID is written as its decimal text, e.g. 5 becomes "5". Only the first
             ' VirtualService's PoolID node is changed.
-            newPoolId.InnerText = m_PoolID
+            poolIdNode.InnerText = m_PoolID
             infoxml.Save(m_RootFolderForImport & WEBINFOXML_FQN)
 
         End If

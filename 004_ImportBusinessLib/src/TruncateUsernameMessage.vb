@@ -6,8 +6,8 @@ Public Class TruncateUsernameMessage
     Inherits System.Windows.Forms.Form
 
     ''' <summary>
-    ''' The caller compares UserInput by number, so this order is fixed: Yes=0, No=1, YesToAll=2,
-    ''' NoToAll=3. 0 and 1 mean ask again for the next user, and 0 and 2 mean truncate.
+    ''' UserInput holds one of these. Yes and No mean ask again for the next user, and Yes and
+    ''' YesToAll mean truncate.
     ''' </summary>
     Public Enum BTNCLICK
         Yes
@@ -20,8 +20,8 @@ Public Class TruncateUsernameMessage
 
     Private Sub TruncateUsernameMessage_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
-        ' Closing the window without pressing a button leaves 0, which the caller treats as Yes.
-        UserInput = 0
+        ' Closing the window without pressing a button leaves Yes.
+        UserInput = BTNCLICK.Yes
 
 
     End Sub
@@ -32,21 +32,21 @@ Public Class TruncateUsernameMessage
         Me.MessageLabel.Text &= "[No to All] to skip this and all such users from migrating."
     End Sub
     Private Sub ButtonYes_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonYes.Click
-        UserInput = CType(BTNCLICK.Yes, Integer)
+        UserInput = BTNCLICK.Yes
         ' Close ends ShowDialog. Under Mono only Close, not Dispose, enables again the forms that
         ' ShowDialog disabled. UserInput is a plain field, read after ShowDialog returns.
         Me.Close()
     End Sub
     Private Sub ButtonNo_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonNo.Click
-        UserInput = CType(BTNCLICK.No, Integer)
+        UserInput = BTNCLICK.No
         Me.Close()
     End Sub
     Private Sub ButtonYestoAll_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonYestoAll.Click
-        UserInput = CType(BTNCLICK.YesToAll, Integer)
+        UserInput = BTNCLICK.YesToAll
         Me.Close()
     End Sub
     Private Sub ButtonNotoAll_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonNotoAll.Click
-        UserInput = CType(BTNCLICK.NoToAll, Integer)
+        UserInput = BTNCLICK.NoToAll
         Me.Close()
     End Sub
 

@@ -54,8 +54,7 @@ Public Class UserImportManager
     ''' The password is the second field, so it cannot contain a space.
     ''' </summary>
     Private Function GetListofUsersAndTheirPwds()
-        Dim objFileMgr As New FileManager
-        Dim readline(), JunkArray() As String
+        Dim readline(), lineFields() As String
         Dim Line As String
         Dim SplitBystring() As Char = {" "c}
         readline = FileManager.GetLinesInFile(m_PathOfMailuserFile)
@@ -70,12 +69,12 @@ Public Class UserImportManager
 
 
             ' Each line of the mailuser.txt is like :userName(space)pwd(space)Sitename1,sitename2
-            JunkArray = Line.Split(SplitBystring)
+            lineFields = Line.Split(SplitBystring)
 
-            If JunkArray.Length >= 2 Then
+            If lineFields.Length >= 2 Then
                 ' When a user appears more than once, the first line wins.
-                If Not m_ListOfAllUsers.Contains(JunkArray(0)) Then
-                    m_ListOfAllUsers.Add(JunkArray(0), JunkArray(1))
+                If Not m_ListOfAllUsers.Contains(lineFields(0)) Then
+                    m_ListOfAllUsers.Add(lineFields(0), lineFields(1))
                 End If
 
             Else
@@ -156,7 +155,7 @@ Public Class UserImportManager
 
         Data &= OldUserName & vbTab & NewUserName
         FileManager.AppendToFile(Data, m_RootOfImportFolder & MODIFIEDUSERNAMEFILE)
-        ServerImportManager.m_objImportLog.AddToLog(CType(lc.TRUNCATEUSER_TO_MODIFIEDFILE, Integer), True, Nothing, Nothing, Nothing)
+        ServerImportManager.m_objImportLog.AddToLog(UserImportTaskId.TRUNCATEUSER_TO_MODIFIEDFILE, True, Nothing, Nothing, Nothing)
     End Sub
 
     ''' <summary>
@@ -214,7 +213,7 @@ Public Class UserImportManager
         ' Get Site Adim username and password 
         GetSiteadminCredentialsandShortname()
         GetListofUsersAndTheirPwds()
-        Dim returndata As String
+        Dim userNameToMigrate As String
         Dim CurrentUsertoMigrate, truncateuname, cmd, updatedtemplate As String
         Dim MigrationofTruncatedUsers As Boolean
         Dim ListofUsersoASite As Hashtable = GetListOfUsersForSite(m_DomainName)
@@ -224,12 +223,12 @@ Public Class UserImportManager
                 If ListofUsersoASite.Count > 0 Then
 
                     If (m_Parent <> "Appliance") Then
-                        updatedtemplate = UpdateUsertemplatewithDomainName(CType((m_toolpath + "\XMLTemplates" + USERTEMPLATE), String), m_Shortname, m_RootOfImportFolder + "\Resellers\" + m_Parent + "\Sites\" + m_DomainName)
+                        updatedtemplate = UpdateUsertemplatewithDomainName(m_toolpath + "\XMLTemplates" + USERTEMPLATE, m_Shortname, m_RootOfImportFolder + "\Resellers\" + m_Parent + "\Sites\" + m_DomainName)
                     Else
-                        updatedtemplate = UpdateUsertemplatewithDomainName(CType((m_toolpath + "\XMLTemplates" + USERTEMPLATE), String), m_Shortname, m_RootOfImportFolder + "\" + m_Parent + "\Sites\" + m_DomainName)
+                        updatedtemplate = UpdateUsertemplatewithDomainName(m_toolpath + "\XMLTemplates" + USERTEMPLATE, m_Shortname, m_RootOfImportFolder + "\" + m_Parent + "\Sites\" + m_DomainName)
                     End If
 
-                    ServerImportManager.m_objImportLog.AddToLog(CType(lc.S_UPDATESITEADMINTEMPLATE, Integer), True, Nothing, m_DomainName, Nothing)
+                    ServerImportManager.m_objImportLog.AddToLog(UserImportTaskId.S_UPDATESITEADMINTEMPLATE, True, Nothing, m_DomainName, Nothing)
 
                     ' The user template command goes into the batch file before any user command
                     ' of the site.
@@ -248,53 +247,53 @@ Public Class UserImportManager
                             ' This setting lives on ServerImportManager, so YesToAll (2) or
                             ' NoToAll (3) suppresses the prompt for later users and later sites of
                             ' the run.
-                            If (ServerImportManager.m_ShowTruncateUserWindowMessage = 0 Or ServerImportManager.m_ShowTruncateUserWindowMessage = 1) Then
+                            If (ServerImportManager.m_ShowTruncateUserWindowMessage = TruncateUsernameMessage.BTNCLICK.Yes Or ServerImportManager.m_ShowTruncateUserWindowMessage = TruncateUsernameMessage.BTNCLICK.No) Then
                                 Dim truncatemessageformobj As New TruncateUsernameMessage()
-                                truncatemessageformobj.UpdateMsgLabelwithUname(CType(CurrentUsertoMigrate & "@" & m_DomainName, String))
+                                truncatemessageformobj.UpdateMsgLabelwithUname(CurrentUsertoMigrate & "@" & m_DomainName)
                                 truncatemessageformobj.ShowDialog()
                                 ServerImportManager.m_ShowTruncateUserWindowMessage = truncatemessageformobj.UserInput
                             End If
-                            If (ServerImportManager.m_ShowTruncateUserWindowMessage = 0 Or ServerImportManager.m_ShowTruncateUserWindowMessage = 2) Then
+                            If (ServerImportManager.m_ShowTruncateUserWindowMessage = TruncateUsernameMessage.BTNCLICK.Yes Or ServerImportManager.m_ShowTruncateUserWindowMessage = TruncateUsernameMessage.BTNCLICK.YesToAll) Then
                                 Try
                                     ' A failure affects only this user, who is logged and skipped.
-                                    returndata = GetTruncatedUserName(CurrentUsertoMigrate, m_Shortname)
+                                    userNameToMigrate = GetTruncatedUserName(CurrentUsertoMigrate, m_Shortname)
 
                                 Catch ex As Exception
-                                    ServerImportManager.m_objStatusLog.AddToStatusLog(CType(loglevel.LogWarning, Integer), CurrentUsertoMigrate & "@" & m_Shortname, CType("Skipping user " & CurrentUsertoMigrate & " for site " & m_DomainName, String), 1, "")
+                                    ServerImportManager.m_objStatusLog.AddToStatusLog(LogManager.StatusFor.User, CurrentUsertoMigrate & "@" & m_Shortname, "Skipping user " & CurrentUsertoMigrate & " for site " & m_DomainName, 1, "")
                                     Continue For
                                 End Try
-                                ServerImportManager.m_objImportLog.AddToLog(CType(lc.TRUNCATEDUSERNAME_SUCCESS, Integer), True, Nothing, CurrentUsertoMigrate, returndata)
+                                ServerImportManager.m_objImportLog.AddToLog(UserImportTaskId.TRUNCATEDUSERNAME_SUCCESS, True, Nothing, CurrentUsertoMigrate, userNameToMigrate)
                             Else
                                 ' A declined user keeps the original name, so the existence check
                                 ' and the skip warning below still run.
-                                returndata = CurrentUsertoMigrate
+                                userNameToMigrate = CurrentUsertoMigrate
                             End If
                         Else
-                            returndata = CurrentUsertoMigrate
+                            userNameToMigrate = CurrentUsertoMigrate
                         End If
                         ' The final, possibly truncated, name is checked. Existing users are
                         ' skipped before they are recorded.
-                        If (objEPW40Helper.ifUserExists(returndata + "@" + m_Shortname)) Then
-                            ServerImportManager.m_objStatusLog.AddToStatusLog(CType(loglevel.LogWarning, Integer), returndata + "@" + m_Shortname, CType("User " & CurrentUsertoMigrate & " for site " & m_DomainName & " already exists.", String), 1, "")
+                        If (objEPW40Helper.ifUserExists(userNameToMigrate + "@" + m_Shortname)) Then
+                            ServerImportManager.m_objStatusLog.AddToStatusLog(LogManager.StatusFor.User, userNameToMigrate + "@" + m_Shortname, "User " & CurrentUsertoMigrate & " for site " & m_DomainName & " already exists.", 1, "")
                             Continue For
                         End If
                         ' The recorded names are what GetTruncatedUserName compares against for
                         ' collisions.
-                        If Not m_ListOfUsersForSite.Contains(returndata) Then
-                            m_ListOfUsersForSite.Add(returndata, ListofUsersoASite(CurrentUsertoMigrate))
+                        If Not m_ListOfUsersForSite.Contains(userNameToMigrate) Then
+                            m_ListOfUsersForSite.Add(userNameToMigrate, ListofUsersoASite(CurrentUsertoMigrate))
                         End If
 
                         ' Truncated users go to the post-migration command file, and the others go
                         ' to the main file.
                         If (MigrationofTruncatedUsers = True) Then
                             ' We should migrate the truncated users, only if they are considered to be migrated using the Pop up.
-                            If (ServerImportManager.m_ShowTruncateUserWindowMessage = 0 Or ServerImportManager.m_ShowTruncateUserWindowMessage = 2) Then
-                                AdduserToImprtCommand(returndata, CType(ListofUsersoASite(CurrentUsertoMigrate), String), True)
+                            If (ServerImportManager.m_ShowTruncateUserWindowMessage = TruncateUsernameMessage.BTNCLICK.Yes Or ServerImportManager.m_ShowTruncateUserWindowMessage = TruncateUsernameMessage.BTNCLICK.YesToAll) Then
+                                AdduserToImprtCommand(userNameToMigrate, CType(ListofUsersoASite(CurrentUsertoMigrate), String), True)
                             Else
-                                ServerImportManager.m_objStatusLog.AddToStatusLog(CType(loglevel.LogWarning, Integer), returndata + "@" + m_Shortname, CType("Skipping user " & CurrentUsertoMigrate & " for site " & m_DomainName, String), 1, "")
+                                ServerImportManager.m_objStatusLog.AddToStatusLog(LogManager.StatusFor.User, userNameToMigrate + "@" + m_Shortname, "Skipping user " & CurrentUsertoMigrate & " for site " & m_DomainName, 1, "")
                             End If
                         Else
-                            AdduserToImprtCommand(returndata, CType(ListofUsersoASite(CurrentUsertoMigrate), String), False)
+                            AdduserToImprtCommand(userNameToMigrate, CType(ListofUsersoASite(CurrentUsertoMigrate), String), False)
                         End If
                     Next
                 End If
@@ -310,23 +309,23 @@ Public Class UserImportManager
         ' Finally updates template.
 
         Dim updatedtemplateForuser As String
-        Dim Uname As String
+        Dim cmd As String
 
-        ServerImportManager.m_objImportLog.AddToLog(CType(lc.S_UPDATESITEADMINTEMPLATE, Integer), True, Nothing, m_DomainName, UserName)
+        ServerImportManager.m_objImportLog.AddToLog(UserImportTaskId.S_UPDATESITEADMINTEMPLATE, True, Nothing, m_DomainName, UserName)
 
         If (m_Parent <> "Appliance") Then
-            updatedtemplateForuser = UpdateUsertemplateAndSave(UserName, Passwd, m_Shortname, CType((m_toolpath + "\XMLTemplates" + "\AddUser.xml"), String), m_RootOfImportFolder + "\Resellers\" + m_Parent + "\Sites\" + m_DomainName + "\")
+            updatedtemplateForuser = UpdateUsertemplateAndSave(UserName, Passwd, m_Shortname, m_toolpath + "\XMLTemplates" + "\AddUser.xml", m_RootOfImportFolder + "\Resellers\" + m_Parent + "\Sites\" + m_DomainName + "\")
         Else
-            updatedtemplateForuser = UpdateUsertemplateAndSave(UserName, Passwd, m_Shortname, CType((m_toolpath + "\XMLTemplates" + "\AddUser.xml"), String), m_RootOfImportFolder + "\" + m_Parent + "\Sites\" + m_DomainName + "\")
+            updatedtemplateForuser = UpdateUsertemplateAndSave(UserName, Passwd, m_Shortname, m_toolpath + "\XMLTemplates" + "\AddUser.xml", m_RootOfImportFolder + "\" + m_Parent + "\Sites\" + m_DomainName + "\")
         End If
 
         ' The command name is shortname_user, for example "a_jo", the output file that the user's
         ' Status row names.
-        Uname = GetCommandForImportUserOrTemplate("user", updatedtemplateForuser, m_Shortname & "_" & UserName, m_Siteadmin, m_SiteadminPassword)
+        cmd = GetCommandForImportUserOrTemplate("user", updatedtemplateForuser, m_Shortname & "_" & UserName, m_Siteadmin, m_SiteadminPassword)
         If Istruncate = True Then
-            AppendToUserImportCommandBatchFile(Uname, m_CommandFilePathPostMigration, m_Shortname, UserName)
+            AppendToUserImportCommandBatchFile(cmd, m_CommandFilePathPostMigration, m_Shortname, UserName)
         Else
-            AppendToUserImportCommandBatchFile(Uname, m_CommandFilePath, m_Shortname, UserName)
+            AppendToUserImportCommandBatchFile(cmd, m_CommandFilePath, m_Shortname, UserName)
         End If
     End Sub
 
@@ -368,15 +367,9 @@ End Class
 ''' <summary>
 ''' Task ids of the user import, with their LogMaster rows.
 ''' </summary>
-Public Enum lc
+Public Enum UserImportTaskId
     S_UPDATESITEADMINTEMPLATE = 3244
     TRUNCATEDUSERNAME_SUCCESS = 3246
     TRUNCATEUSER_TO_MODIFIEDFILE = 3248
 End Enum
 
-''' <summary>
-''' The kind of the Status row a user writes (LogManager.StatusFor.User).
-''' </summary>
-Public Enum LogLevel
-    LogWarning = LogManager.StatusFor.User
-End Enum
