@@ -40,7 +40,7 @@ Public Class frmImportLog
 
     End Function
 
-    Private Sub frmExportLog_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmImportLog_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim dsStautsLog As DataSet
 
         lblHead.Text = "Log Details For " & sTableName & " (Last Import Operation)"
@@ -157,9 +157,9 @@ Public Class frmImportLog
                                 End If
                             ElseIf .Tables(0).Rows(iRowNumber).Item(iColNumber) = 1 OrElse .Tables(0).Rows(iRowNumber).Item(iColNumber) = True Then
                                 objListItem.SubItems.Add("Success")
-                            ElseIf .Tables(0).Rows(iRowNumber).Item(iColNumber) = CType(2, Integer) Then
+                            ElseIf .Tables(0).Rows(iRowNumber).Item(iColNumber) = 2 Then
                                 objListItem.SubItems.Add("In progress")
-                            ElseIf .Tables(0).Rows(iRowNumber).Item(iColNumber) = CType(3, Integer) Then
+                            ElseIf .Tables(0).Rows(iRowNumber).Item(iColNumber) = 3 Then
                                 objListItem.SubItems.Add("Skipped")
                             End If
                         ElseIf .Tables(0).Columns(iColNumber).ColumnName = "ResellerOrSite" Then

@@ -364,8 +364,8 @@ Public Class frmImportUtility
 
     Private Sub cmdImportLog_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
         Try
-            Dim objExportLogManager As New ImportLogManager(Utility.GetToolPathForUI() & "\Database\MigrationLog.mdb", Nothing)
-            If (objExportLogManager.IfRecordsPresentInLog = True) Then
+            Dim objImportLogManager As New ImportLogManager(Utility.GetToolPathForUI() & "\Database\MigrationLog.mdb", Nothing)
+            If (objImportLogManager.IfRecordsPresentInLog = True) Then
                 Dim objViewLogUI As Form = New frmImportLog(frmImportLog.TableName.ImportLog)
                 objViewLogUI.ShowDialog()
             Else
@@ -379,9 +379,9 @@ Public Class frmImportUtility
 
     Private Sub cmdStatusLog_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdStatusLog.Click
         Try
-            Dim objExportStatusManager As New StatusLogManager(Utility.GetToolPathForUI() & "\Database\MigrationLog.mdb", Nothing)
+            Dim objStatusLogManager As New StatusLogManager(Utility.GetToolPathForUI() & "\Database\MigrationLog.mdb", Nothing)
 
-            If (objExportStatusManager.IfRecordsPresentInLog = True) Then
+            If (objStatusLogManager.IfRecordsPresentInLog = True) Then
                 Dim objViewStatusUI As Form = New frmImportLog(frmImportLog.TableName.Status)
                 objViewStatusUI.ShowDialog()
             Else

@@ -23,7 +23,6 @@ Public Class frmLogHistory
 
     Private Sub frmLogHistory_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
-        Dim foundFile As String
         Dim LstItem As ListViewItem
         Dim i As Integer
         Dim log_files() As String
@@ -33,10 +32,9 @@ Public Class frmLogHistory
         Array.Reverse(log_files)
         For i = 0 To log_files.Length - 1
             LstItem = Me.lvwLogFiles.Items.Add(((i + 1).ToString))
-            foundFile = log_files(i)
             ' Keeps only the file name; the Click handler rejoins it to m_FolderPath with a
             ' backslash.
-            LstItem.SubItems.Add(System.IO.Path.GetFileName(foundFile)) 'v1.0.2342
+            LstItem.SubItems.Add(System.IO.Path.GetFileName(log_files(i))) 'v1.0.2342
 
         Next
     End Sub
