@@ -42,7 +42,7 @@ Public Class DataManager
     End Sub
 
     Private Sub PopulateExcludeFolderList(ByVal domainName As String)
-        ServerExportManager.m_objExportLog.AddToLog(LogResourceIDConstants.Log_Export_Appliance_PopulateExcelFodlerList, True, , domainName)
+        ServerExportManager.m_objExportLog.AddToLog(LogResourceIDConstants.Log_Export_Appliance_PopulateExcludeFolderList, True, , domainName)
         ' Paths are stored in upper case, like the file entries, so both lists use one casing.
         ' These folders are left out of the general fsdata copy because the service-specific
         ' steps export them.
@@ -57,14 +57,14 @@ Public Class DataManager
         m_ExcludeFolderList.Add(m_SourcePath.ToUpper & "\VAR\USAGE\WEB")
         m_ExcludeFolderList.Add(m_SourcePath.ToUpper & "\MYSQL")
         m_ExcludeFolderList.Add(m_SourcePath.ToUpper & "\MAIL")
-        ServerExportManager.m_objExportLog.AddToLog(LogResourceIDConstants.Log_Export_Appliance_PopulateExcelFodlerList_End, True, , domainName)
+        ServerExportManager.m_objExportLog.AddToLog(LogResourceIDConstants.Log_Export_Appliance_PopulateExcludeFolderList_End, True, , domainName)
     End Sub
 
     Private Sub PopulateExcludeFileList(ByVal domainName As String)
-        ServerExportManager.m_objExportLog.AddToLog(LogResourceIDConstants.Log_Export_Appliance_PopulateExcelFileList, True)
+        ServerExportManager.m_objExportLog.AddToLog(LogResourceIDConstants.Log_Export_Appliance_PopulateExcludeFileList, True)
         AddUnWantedSQLFilesToExcludeFileList()
         AddCustomErrorFilesToExcludeFileList(domainName)
-        ServerExportManager.m_objExportLog.AddToLog(LogResourceIDConstants.Log_Export_Appliance_PopulateExcelFileList_End, True)
+        ServerExportManager.m_objExportLog.AddToLog(LogResourceIDConstants.Log_Export_Appliance_PopulateExcludeFileList_End, True)
     End Sub
 
     Private Sub AddUnWantedSQLFilesToExcludeFileList()
@@ -141,7 +141,7 @@ Public Class DataManager
                 ' This keeps only the file name, e.g. "D:\DATA\SITE1\ERR\404.HTM" becomes
                 ' "404.HTM". With no backslash, LastIndexOf gives -1, so the whole string is
                 ' kept.
-                errorFileNameWithOutPath = errorFileName.ToString.Substring(errorFileName.LastIndexOf("\") + 1)
+                errorFileNameWithOutPath = errorFileName.Substring(errorFileName.LastIndexOf("\") + 1)
                 FileManager.CopyFile(CType(errorFileList(i), String), m_targetPath & "\w3svc_2.0.0\wwwroot\CustomErrorFiles\" & errorFileNameWithOutPath)
             Next
             ' wwwroot is copied with the exclude lists, so the custom error pages copied above
@@ -176,14 +176,6 @@ Public Class DataManager
     Private Sub CopyMySQLData()
         ServerExportManager.m_objExportLog.AddToLog(LogResourceIDConstants.Log_Export_Appliance_CopyMySQLData, True, , m_domainname)
 
-
-        Dim target, domainNameSuffix As String
-        target = m_targetPath
-        ' This is the last segment of the source path, e.g. "D:\data\site12" gives "site12".
-        domainNameSuffix = m_sourcePath.Substring(m_SourcePath.LastIndexOf("\") + 1)
-
-        Dim fileManagerData(1) As String
-        fileManagerData(0) = domainNameSuffix
 
         If IsServiceEnabled(SiteExportManager.ServiceType.mysql, m_Services) Then
             FolderManager.CreateFolder("mysql_data", m_targetPath & "\mysql_1.5.0")
@@ -250,19 +242,19 @@ Public Class ApplianceODBCExportHelper
 
         applianceOdbcXMLDoc.InnerXml = "<ApplianceData></ApplianceData>"
 
-        Dim DNSName, DSNType As String
+        Dim dsnName, DSNType As String
         ' Hashtable enumeration order is unspecified, so the DSN order in the output file can
         ' differ between runs.
         While enumerator.MoveNext
-            DNSName = CType(enumerator.Key, String)
+            dsnName = CType(enumerator.Key, String)
             DSNType = CType(enumerator.Value, String)
             ' The Hashtable values written in GetListOfApplianceDSNs ("ACCESS", "SQL") must
             ' match these enum names exactly. Any other value is skipped silently.
             Select Case DSNType
                 Case ApplianceODBCExportHelper.DSNType.ACCESS.ToString
-                    nodeString.Append(AppendAccessDSNToODBCXML(DNSName, template_Access).OuterXml.ToString)
+                    nodeString.Append(AppendAccessDSNToODBCXML(dsnName, template_Access).OuterXml)
                 Case ApplianceODBCExportHelper.DSNType.SQL.ToString
-                    nodeString.Append(AppendSQLDSNToODBCXML(DNSName, template_SQL).OuterXml.ToString)
+                    nodeString.Append(AppendSQLDSNToODBCXML(dsnName, template_SQL).OuterXml)
             End Select
         End While
         ' Each DSN node is rendered to text and the whole set is parsed back under the root in
@@ -317,14 +309,14 @@ Public Class ApplianceODBCExportHelper
         Dim listOfSQLDSN() As String = SQLServerDSNData.GETSQLDSNNameList
         Dim listOfDataDomainPathForAllSites() As String = GetListOfDataDomainPathForAllSites()
         Dim i As Integer
-        Dim dbqPath As String
+        Dim dsnPath As String
         'List Access DSNs which do not belong to any site
         For i = 0 To listOfAccessDSNFromRegistry.Length - 1
-            dbqPath = AccessDSNData.ODBC_REGISTRY_ROOTPATH & listOfAccessDSNFromRegistry(i)
+            dsnPath = AccessDSNData.ODBC_REGISTRY_ROOTPATH & listOfAccessDSNFromRegistry(i)
             ' An Access DSN counts as a site's DSN when its DBQ path starts with any site's
             ' dataShortPath, e.g. "C:\S1\db\a.mdb" against "C:\S1". When there are no sites,
             ' every Access DSN is exported.
-            If Not IsDBQPathBelongsToSite(AccessDSNData.GetDBQPath(dbqPath), listOfDataDomainPathForAllSites) Then
+            If Not IsDBQPathBelongsToSite(AccessDSNData.GetDBQPath(dsnPath), listOfDataDomainPathForAllSites) Then
                 ' Hashtable.Add throws on a duplicate key, so a DSN name must not appear in
                 ' both the Access list and the SQL list.
                 hashApplianceDSNs.Add(listOfAccessDSNFromRegistry(i), "ACCESS")
@@ -376,7 +368,7 @@ Public Class ApplianceODBCExportHelper
             Dim completeDSNPath As String = AccessDSNData.ODBC_REGISTRY_ROOTPATH & sqlDSNName
             ' The comparison ignores case because both sides are upper-cased. Any single admin
             ' match marks the DSN as a site DSN.
-            If SQLServerDSNData.GetLastUser(CType(completeDSNPath, String)).ToUpper = siteAdminList(i).ToUpper Then
+            If SQLServerDSNData.GetLastUser(completeDSNPath).ToUpper = siteAdminList(i).ToUpper Then
                 ServerExportManager.m_objExportLog.AddToLog(LogResourceIDConstants.Log_Export_Appliance_IsApplianceSQLDSNASiteDSN_End, True)
                 Return True
             End If
@@ -388,15 +380,15 @@ Public Class ApplianceODBCExportHelper
     Private Function GetListOfSiteAdmins() As ArrayList
         ServerExportManager.m_objExportLog.AddToLog(LogResourceIDConstants.Log_Export_Appliance_GetListOfSiteAdmins, True)
         Dim siteAdminList As New ArrayList
-        Dim listOfDataDomainPath() As String
+        Dim domainNameList() As String
         Dim userName As String
         Dim i As Integer
         Dim registry As New RegistryHelper(RegistryHelper.BaseKeyReference.LocalMachine)
-        listOfDataDomainPath = registry.GetListOfSubKeyNames("SOFTWARE\Minonex\WEBppliance\domains")
-        For i = 0 To listOfDataDomainPath.Length - 1
+        domainNameList = registry.GetListOfSubKeyNames("SOFTWARE\Minonex\WEBppliance\domains")
+        For i = 0 To domainNameList.Length - 1
             ' Each domain key adds one entry, taken from its "user" value. Duplicates are
             ' kept, and they do not affect the match.
-            userName = registry.GetKeyValue("SOFTWARE\Minonex\WEBppliance\domains\" & listOfDataDomainPath(i), "user")
+            userName = registry.GetKeyValue("SOFTWARE\Minonex\WEBppliance\domains\" & domainNameList(i), "user")
             siteAdminList.Add(userName)
         Next
         ServerExportManager.m_objExportLog.AddToLog(LogResourceIDConstants.Log_Export_Appliance_GetListOfSiteAdmins_End, True)

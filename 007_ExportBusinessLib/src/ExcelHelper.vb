@@ -34,7 +34,7 @@ Public Class ExcelHelper
 
         ServerExportManager.m_objExportLog.AddToLog(TraceId.GET_EXCEL_DATA_IN_DATA_SET_METHOD_CALLED)
 
-        Dim reselerData As DataSet
+        Dim excelData As DataSet
         Dim dataAdapter As OleDbDataAdapter
         Dim objConnection As OleDbConnection
 
@@ -43,19 +43,19 @@ Public Class ExcelHelper
         ' [SiteData$] names the worksheet SiteData. By default the provider takes the first row as
         ' column names, so the sheet needs DomainName and LoginSuffix headers.
         dataAdapter = New OleDbDataAdapter("Select DomainName, LoginSuffix from [SiteData$]", objConnection)
-        reselerData = New DataSet()
+        excelData = New DataSet()
         ' Callers look up the tables by the names "SiteData" and "ResellerData", so these names
         ' must stay in step with them.
-        dataAdapter.Fill(reselerData, "SiteData")
+        dataAdapter.Fill(excelData, "SiteData")
 
         dataAdapter = New OleDbDataAdapter("Select ResellerName, DomainName, LoginSuffix from [ResellerData$]", objConnection)
-        dataAdapter.Fill(reselerData, "ResellerData")
+        dataAdapter.Fill(excelData, "ResellerData")
 
         objConnection.Close()
 
         ServerExportManager.m_objExportLog.AddToLog(TraceId.GET_EXCEL_DATA_IN_DATA_SET_METHOD_EXITED)
 
-        Return reselerData
+        Return excelData
 
     End Function
 End Class

@@ -55,7 +55,6 @@ Public Class ExportInputChecker
     ''' the array is left as it was passed in.
     ''' </summary>
     Public Function ValidateMailUserFile(ByVal FilePath As String, ByRef ErrorsArray() As String, Optional ByVal arrSelectedsites() As ServerExportManager.SiteOwnerData = Nothing) As Boolean
-        Dim objFile As New FileManager
         Dim Data As String
         Dim ErrorsPresent As Boolean = False
         Dim LinesArray As String()
@@ -103,26 +102,26 @@ Public Class ExportInputChecker
                     If (mailuserinfo(0).IndexOf("@") = -1) Then
                         ErrorsPresent = True
                         ReDim Preserve ErrorsArray(ErrorIndex)
-                        ErrorsArray(ErrorIndex) = "Invalid username: " & CType(mailuserinfo(0), String).ToString()
+                        ErrorsArray(ErrorIndex) = "Invalid username: " & mailuserinfo(0)
                         ErrorIndex += 1
                     Else
                         Dim usersiteinfo As String() = mailuserinfo(0).Split(CType("@", Char))
                         If (Array.BinarySearch(arrSites, usersiteinfo(1)) >= 0) Then
                             ' Mail is checked only for sites that passed the selection check, so
                             ' an unselected site never reaches the registry.
-                            Dim IsMailProvisionedForsite As Boolean = VerifySiteHasMail(CStr(usersiteinfo(1)))
+                            Dim IsMailProvisionedForsite As Boolean = VerifySiteHasMail(usersiteinfo(1))
                             If (IsMailProvisionedForsite = False) Then
                                 ErrorsPresent = True
                                 ReDim Preserve ErrorsArray(ErrorIndex)
-                                ErrorsArray(ErrorIndex) = "Invalid user: " & CType(mailuserinfo(0), String).ToString() & ". The site: " _
-                                                        & CStr(usersiteinfo(1)) & " does not have mail provisioned."
+                                ErrorsArray(ErrorIndex) = "Invalid user: " & mailuserinfo(0) & ". The site: " _
+                                                        & usersiteinfo(1) & " does not have mail provisioned."
                                 ErrorIndex += 1
                             End If
                         Else
                             ErrorsPresent = True
                             ReDim Preserve ErrorsArray(ErrorIndex)
-                            ErrorsArray(ErrorIndex) = "Invalid username: " & CType(mailuserinfo(0), String).ToString() & ". The site with name: " _
-                                                & CStr(usersiteinfo(1)) & " is not selected for export or does not exists."
+                            ErrorsArray(ErrorIndex) = "Invalid username: " & mailuserinfo(0) & ". The site with name: " _
+                                                & usersiteinfo(1) & " is not selected for export or does not exists."
                             ErrorIndex += 1
                         End If
                     End If

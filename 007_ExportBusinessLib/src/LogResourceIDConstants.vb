@@ -4,10 +4,10 @@
 Public Enum LogResourceIDConstants
     Log_Export_Appliance_Ctor_Start = 2686
     Log_Export_Appliance_Ctor_End = 2687
-    Log_Export_Appliance_PopulateExcelFodlerList = 2688
-    Log_Export_Appliance_PopulateExcelFodlerList_End = 2689
-    Log_Export_Appliance_PopulateExcelFileList = 2690
-    Log_Export_Appliance_PopulateExcelFileList_End = 2691
+    Log_Export_Appliance_PopulateExcludeFolderList = 2688
+    Log_Export_Appliance_PopulateExcludeFolderList_End = 2689
+    Log_Export_Appliance_PopulateExcludeFileList = 2690
+    Log_Export_Appliance_PopulateExcludeFileList_End = 2691
     Log_Export_Appliance_AddUnWantedSQLFilesToExcludeFileList = 2692
     Log_Export_Appliance_AddUnWantedSQLFilesToExcludeFileList_End = 2693
     Log_Export_Appliance_AddCustomErrorFilesToExcludeFileList = 2694

@@ -23,7 +23,6 @@ Public Class ODBCData
 
     Private Sub InitialiseSQLDSNList(ByVal siteAdmin As String)
         ServerExportManager.m_objExportLog.AddToLog(2544, True, Nothing, m_DomainName, Nothing)
-        Dim regHelper As New RegistryHelper(RegistryHelper.BaseKeyReference.HKEY_LOCAL_MACHINE)
 
         Dim uLoop, oLoop As Integer
         Dim tempDSNList() As String

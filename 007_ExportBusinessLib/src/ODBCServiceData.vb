@@ -78,21 +78,21 @@ Public Class ODBCServiceData
         m_TotalMyODBCDSNCount = 0
         m_CurrentMyODBCDSNCount = 0
 
-        Dim oldSqlDSNList() As String
-        Dim oldAccessDSNlist() As String
+        Dim actualSqlDSNList() As String
+        Dim actualAccessDSNList() As String
 
         ' SQL Server DSNs count as the site's when their last user equals siteAdmin. Access
         ' DSNs count when their database path lies under the domain's data folder.
-        oldSqlDSNList = ODBCData.GetActualSQLDSNList(siteAdmin)
-        oldAccessDSNlist = ODBCData.GetActualAccessDSNList(domainName)
+        actualSqlDSNList = ODBCData.GetActualSQLDSNList(siteAdmin)
+        actualAccessDSNList = ODBCData.GetActualAccessDSNList(domainName)
 
         m_DomainName = domainName
-        Call InitialiseDSNList(oldSqlDSNList, oldAccessDSNlist)
+        Call InitialiseDSNList(actualSqlDSNList, actualAccessDSNList)
 
-        If IsNothing(oldSqlDSNList) Then
+        If IsNothing(actualSqlDSNList) Then
             m_CurrentSQLDSNCount = 0
         Else
-            m_CurrentSQLDSNCount = oldSqlDSNList.Length
+            m_CurrentSQLDSNCount = actualSqlDSNList.Length
         End If
 
         ' A total never ends below the current count, so the exported total covers every DSN
@@ -101,10 +101,10 @@ Public Class ODBCServiceData
             m_TotalSQLDSNCount = m_CurrentSQLDSNCount
         End If
 
-        If (IsNothing(oldAccessDSNlist)) Then
+        If (IsNothing(actualAccessDSNList)) Then
             m_CurrentAccessDSNCount = 0
         Else
-            m_CurrentAccessDSNCount = oldAccessDSNlist.Length
+            m_CurrentAccessDSNCount = actualAccessDSNList.Length
         End If
 
         If m_TotalAccessDSNCount < m_CurrentAccessDSNCount Then

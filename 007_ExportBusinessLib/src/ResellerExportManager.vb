@@ -63,10 +63,8 @@ Public Class ResellerExportManager
     ''' </summary>
     Public Shared Function GetListOfResellers() As String()
 
-        Dim list() As String
         Dim regHelper As RegistryHelper = New RegistryHelper
-        list = regHelper.GetListOfSubKeyNames(ResellersKeyPath)
-        Return list
+        Return regHelper.GetListOfSubKeyNames(ResellersKeyPath)
 
     End Function
 
@@ -130,7 +128,7 @@ Public Class ResellerExportManager
     ''' </summary>
     Private Function GetSiteLoginSuffix(ByVal siteName As String) As String
 
-        Dim logSuffix As String
+        Dim loginSuffix As String
         m_objExportLog.AddToLog(MessageID.FN_ENTRY_GET_SITE_LOGIN_SUFFIX)
 
         'If siteName is provided, then Login Suffix is returns
@@ -139,11 +137,11 @@ Public Class ResellerExportManager
         For Each dr In m_dsResellersSitesDetails.Tables(0).Rows
             If (dr("DomainName") = siteName) Then
                 m_objExportLog.AddToLog(MessageID.MSG_LOGINSUFFIX_FOUND_FOR_SITE)
-                logSuffix = dr("LoginSuffix")
+                loginSuffix = dr("LoginSuffix")
                 Exit For
             End If
         Next
-        Return logSuffix
+        Return loginSuffix
 
     End Function
 
@@ -189,18 +187,15 @@ Public Class ResellerExportManager
     'bug 2145
     Public Function GetResellerquotas(ByRef sites As String()) As Hashtable
 
-        Dim sitelist As String()
-
         'To collect the reseller registry settings
         Dim resellerupdatedata As Hashtable = GetResellerUpdateData()
         ' sites receives Nothing when the reseller owns no site. The quota hashtable is
         ' returned in both cases.
         sites = GetResellerSiteList()
-        sitelist = sites
 
         'No need to calculate the total number of Sites if site Array is null.
         'Hence returning resellerupdatedata from here.
-        If (sitelist Is Nothing) Then
+        If (sites Is Nothing) Then
             Return resellerupdatedata
         End If
 
@@ -625,8 +620,6 @@ Public Class ResellerExportManager
     Private Sub CreateResellerFolderStructure()
 
         m_objExportLog.AddToLog(MessageID.FN_ENTRY_CREATE_RESELLER_FOLDER_STRUCTURE)
-
-        Dim objFolderManager As New FolderManager
         Dim siteRootPath As String
 
         'Create reseller folder structure only if it doesn't exists

@@ -103,16 +103,15 @@ Public Class ServerExportManager
         ' that path. All reseller and site-suffix lookups then use the resulting DataSet.
         FillSitesResellersData()
 
-        InitialiseTemperaryFolderPath()
+        InitialiseTemplateFolderPath()
 
         m_objExportLog.AddToLog(2754, True, Nothing, Nothing, Nothing)
     End Sub
 
-    Private Sub InitialiseTemperaryFolderPath()
+    Private Sub InitialiseTemplateFolderPath()
         m_objExportLog.AddToLog(2760, True, Nothing, Nothing, Nothing)
 
-        Dim strInstallationPath As String = m_ApplicationPath
-        m_TemplateFolderPath = String.Format("{0}\XMLTemplates", strInstallationPath)
+        m_TemplateFolderPath = String.Format("{0}\XMLTemplates", m_ApplicationPath)
 
         m_objExportLog.AddToLog(2762, True, Nothing, Nothing, Nothing)
     End Sub
@@ -217,7 +216,7 @@ Public Class ServerExportManager
         ' A server export builds the appliance folders once, including Logo and ODBC. A
         ' selected-sites export builds them only when an appliance administrator site is selected,
         ' and never adds Logo or ODBC.
-        If m_exportType = 0 Then
+        If m_exportType = EXPORTTYPE.SERVER Then
             CreateApplianceFolderStructure()
             ExportServer()
         Else
@@ -553,7 +552,7 @@ Public Class ServerExportManager
             For j = 0 To siteList.Count - 1
                 keySiteName = siteList(j)
                 ' Add in the sorted order.
-                currentSiteOwnerData = New SiteOwnerData(CStr(keySiteName), arrAllResellers(i))
+                currentSiteOwnerData = New SiteOwnerData(keySiteName, arrAllResellers(i))
                 listSites.Add(currentSiteOwnerData)
             Next
         Next
@@ -727,9 +726,9 @@ Public Class ServerExportManager
         Dim i As Integer
         Dim resellerName As String
 
-        If m_exportType = 0 Then
+        If m_exportType = EXPORTTYPE.SERVER Then
             objResellerList = ResellerExportManager.GetListOfResellers()
-        ElseIf m_exportType = 1 Then
+        ElseIf m_exportType = EXPORTTYPE.SELECTED_SITES Then
             ' Starting at -1 makes the first ReDim create one slot. A reseller owning several
             ' selected sites is added once per site.
             countReseller = -1
@@ -768,7 +767,7 @@ Public Class ServerExportManager
 
         Dim listOfResllerWithNoExcelInfo() As String
         Dim loopINdex As Integer
-        Dim flagNoExcelInfo As Boolean
+        Dim flagResellerRowFound As Boolean
         Dim listSize As Integer = -1
         Dim rowLoop As Integer
         Dim dtResellerData As DataTable
@@ -778,7 +777,7 @@ Public Class ServerExportManager
         dtResellerData = m_dsSitesResellerDetails.Tables("ResellerData")
 
         For loopINdex = 0 To resellerList.Length - 1
-            flagNoExcelInfo = False
+            flagResellerRowFound = False
             For rowLoop = 0 To dtResellerData.Rows.Count - 1
                 ' Names are matched trimmed and case-insensitively, and only the first matching
                 ' row is used.
@@ -791,11 +790,11 @@ Public Class ServerExportManager
                     End If
                     ' The flag means a row was found, even if that row lacks data. Missing fields
                     ' are reported above instead.
-                    flagNoExcelInfo = True
+                    flagResellerRowFound = True
                     Exit For
                 End If
             Next
-            If Not (flagNoExcelInfo) Then
+            If Not (flagResellerRowFound) Then
                 indexfound = -1
                 If Not IsNothing(listOfResllerWithNoExcelInfo) Then
                     ' BinarySearch needs a sorted array. The search keeps each reseller without a
@@ -851,8 +850,6 @@ Public Class ServerExportManager
     Private Function CreateExportFolderStructure()
         m_objExportLog.AddToLog(2002, True, Nothing, Nothing, Nothing)
 
-        Dim objFolderManager As New FolderManager
-
         'If file already exists from before, delete all old files.
 
         If (IsExportFolderStructureExists()) Then
@@ -896,8 +893,6 @@ Public Class ServerExportManager
     Private Function CreateApplianceFolderStructure()
 
         m_objExportLog.AddToLog(2010, True, Nothing, Nothing, Nothing)
-
-        Dim objFolderManager As New FolderManager
         Dim rootPath
         rootPath = m_rootFolderForExport & "\Export36\"
 
@@ -914,7 +909,7 @@ Public Class ServerExportManager
 
             ' Only a server export writes a logo and ODBC settings, so only it needs these
             ' folders.
-            If m_exportType = 0 Then
+            If m_exportType = EXPORTTYPE.SERVER Then
                 ' Logo folder inside Appliance  folder
                 FolderManager.CreateFolder("Logo", rootPath & "Appliance\")
 

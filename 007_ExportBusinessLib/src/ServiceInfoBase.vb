@@ -102,7 +102,7 @@ Public Class ServiceInfoBase
     Private Sub InsertServiceInfoIntoTemplate(ByVal p_obj As Object, ByVal classNode As XmlNode)
         m_objExportLog.AddToLog(2310)
 
-        Dim xmlDoc As New XmlDocument
+        Dim xmlDoc As XmlDocument
         Dim filePath As String = GetFilePath(classNode)
         xmlDoc = LoadXMLTemplate(filePath)
         Dim objServiceNode As XmlNode = GetServiceNode(classNode, xmlDoc)
@@ -121,15 +121,15 @@ Public Class ServiceInfoBase
     Public Sub RemoveServiceXMLFromTemplate()
         m_objExportLog.AddToLog(2314)
 
-        Dim objPHPXmlDoc As New XmlDocument
+        Dim objXmlDoc As New XmlDocument
         Dim objClassNode As XmlNode = GetClassNodeForPropertyValueRegistryPathXML()
         Dim filePath As String = GetFilePath(objClassNode)
-        objPHPXmlDoc.Load(filePath)
+        objXmlDoc.Load(filePath)
         ' The service node must be a direct child of Site/Services/VirtualService, otherwise
         ' RemoveChild throws.
-        Dim objServicesNode As XmlNode = CType(objPHPXmlDoc, XmlNode).SelectSingleNode("Site/Services/VirtualService")
-        objServicesNode.RemoveChild(GetServiceNode(objClassNode, objPHPXmlDoc))
-        objPHPXmlDoc.Save(filePath)
+        Dim objServicesNode As XmlNode = objXmlDoc.SelectSingleNode("Site/Services/VirtualService")
+        objServicesNode.RemoveChild(GetServiceNode(objClassNode, objXmlDoc))
+        objXmlDoc.Save(filePath)
 
         m_objExportLog.AddToLog(2316)
 
@@ -143,7 +143,7 @@ Public Class ServiceInfoBase
         ' stops at the first node whose Name child equals ServiceName.
         Dim strXpath As String = objNodeCheckService("CheckServiceNameInPath").InnerText
         Dim stringAttributeValue As String = objNodeCheckService("ServiceName").InnerText
-        Dim NodeList As XmlNodeList = CType(xmldoc.DocumentElement, XmlNode).SelectNodes(strXpath)
+        Dim NodeList As XmlNodeList = xmldoc.DocumentElement.SelectNodes(strXpath)
 
         Dim objNode As XmlNode
         For Each objNode In NodeList
@@ -170,11 +170,9 @@ Public Class ServiceInfoBase
 
         m_objExportLog.AddToLog(2324)
 
-        Dim fpath As String = classNode("FilePath").InnerText
-
         ' Joined without a separator, so the root or FilePath must supply one. For example,
         ' "C:\Sites\a" and "\Template.xml" give "C:\Sites\a\Template.xml".
-        Return m_SiteRootFolder & fpath
+        Return m_SiteRootFolder & classNode("FilePath").InnerText
     End Function
 
     ''' <summary>
@@ -192,7 +190,7 @@ Public Class ServiceInfoBase
 
         ' The class name is placed inside single quotes in the XPath, so it must not contain
         ' an apostrophe.
-        Return CType(templateXmlDoc.DocumentElement, XmlNode).SelectSingleNode("Site/" & "Class[@name='" & m_ClassName & "']")
+        Return templateXmlDoc.DocumentElement.SelectSingleNode("Site/" & "Class[@name='" & m_ClassName & "']")
     End Function
 
     ''' <summary>
@@ -252,14 +250,14 @@ Public Class ServiceInfoBase
     Public Function GetDataInSOAPFormat(ByVal p_Data As Object) As String
         m_objExportLog.AddToLog(2338)
 
-        Dim sow As New SoapFormatter
+        Dim formatter As New SoapFormatter
         Dim stream As New MemoryStream
         If IsNothing(p_Data) Then
-            sow.Serialize(stream, New Object)
+            formatter.Serialize(stream, New Object)
             m_objExportLog.AddToLog(2340)
             Return Encoding.UTF8.GetString(stream.GetBuffer(), 0, CInt(stream.Length))
         Else
-            sow.Serialize(stream, p_Data)
+            formatter.Serialize(stream, p_Data)
             ' GetBuffer returns the whole internal buffer, which can be longer than the data.
             ' Length limits decoding to the bytes actually written.
             Dim objstrData As String = Encoding.UTF8.GetString(stream.GetBuffer(), 0, CInt(stream.Length))

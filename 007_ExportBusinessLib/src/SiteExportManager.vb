@@ -206,7 +206,6 @@ Public Class SiteExportManager
 
         m_objExportLog.AddToLog(2126, True, Nothing, m_domainName, Nothing)
 
-        Dim objFolder As New FolderManager()
         Dim webhostingPath As String 'relative to /export36/sites/sitename/Services
 
         FolderManager.CreateFolder(m_domainName, m_OwnerRootFolderName)

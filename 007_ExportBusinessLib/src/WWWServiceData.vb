@@ -568,11 +568,11 @@ Public Class WWWServiceData
     ''' Maps the protection value for import: 2 becomes 0, and any other value becomes 1. For
     ''' example, 0 gives 1 and 1 stays 1. The result reaches the caller through the ByRef parameter.
     ''' </summary>
-    Private Function ConvertProtectionValueForImport(ByRef m_IISApplProtection As Object) As Object
-        If m_IISApplProtection = 2 Then
-            m_IISApplProtection = 0
+    Private Function ConvertProtectionValueForImport(ByRef protectionValue As Object) As Object
+        If protectionValue = 2 Then
+            protectionValue = 0
         Else
-            m_IISApplProtection = 1
+            protectionValue = 1
         End If
     End Function
 

@@ -283,11 +283,11 @@ Public Class WebHostingData : Inherits ServiceInfoBase
         m_objExportLog.AddToLog(2576, , , m_DomainName)
         Dim objClassNode As XmlNode = GetClassNodeForPropertyValueRegistryPathXML()
 
-        Dim objPHPXmlDoc As New XmlDocument
+        Dim objXmlDoc As XmlDocument
         Dim filePath As String = GetFilePath(objClassNode)
-        objPHPXmlDoc = LoadXMLTemplate(filePath)
-        Dim objService As XmlNode = GetServiceNode(objClassNode, objPHPXmlDoc)
-        Dim strInsertContentsInTag As String = CType(objClassNode("InsertIntoXML"), XmlNode)("InsertContentsInTag").InnerText
+        objXmlDoc = LoadXMLTemplate(filePath)
+        Dim objService As XmlNode = GetServiceNode(objClassNode, objXmlDoc)
+        Dim strInsertContentsInTag As String = objClassNode("InsertIntoXML")("InsertContentsInTag").InnerText
 
         ' This always inserts into the existing template and does not check whether InsertIntoXML
         ' has content, unlike WriteClassDataToXMLFile.
@@ -295,10 +295,10 @@ Public Class WebHostingData : Inherits ServiceInfoBase
 
         ' The path is relative to the document element. The domain is written in the same save as
         ' the service data.
-        Dim objSiteDataNameNode As XmlNode = CType(objPHPXmlDoc.DocumentElement, XmlNode).SelectSingleNode("SiteData" + "/" + "Name")
+        Dim objSiteDataNameNode As XmlNode = objXmlDoc.DocumentElement.SelectSingleNode("SiteData" + "/" + "Name")
         objSiteDataNameNode.InnerText = m_DomainName
 
-        objPHPXmlDoc.Save(filePath)
+        objXmlDoc.Save(filePath)
 
         m_objExportLog.AddToLog(2578, , , m_DomainName)
 
@@ -314,7 +314,7 @@ Public Class WebHostingData : Inherits ServiceInfoBase
         Dim objNodeCheckService As XmlNode = classNode("InsertIntoXML")
         Dim strXpath As String = objNodeCheckService("CheckServiceNameInPath").InnerText
         Dim stringAttributeValue As String = objNodeCheckService("ServiceName").InnerText
-        Dim NodeList As XmlNodeList = CType(xmlDoc.DocumentElement, XmlNode).SelectNodes(strXpath)
+        Dim NodeList As XmlNodeList = xmlDoc.DocumentElement.SelectNodes(strXpath)
 
         Dim objNode As XmlNode
         For Each objNode In NodeList

@@ -42,7 +42,7 @@ Public Class ZoneDetails
         Dim index As Integer
         index = GetSOARecordIndex()
         ' Continuation lines are appended to that first matching entry.
-        m_objDomainDetails(index) = CType(m_objDomainDetails(index) + value, String)
+        m_objDomainDetails(index) = m_objDomainDetails(index) + value
         ServerExportManager.m_objExportLog.AddToLog(2502, True, Nothing, Nothing, Nothing)
     End Sub
 

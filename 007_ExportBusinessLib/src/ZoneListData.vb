@@ -104,7 +104,6 @@ Public Class ZoneListData
 	Private Function ParseFileData() As String()
            ServerExportManager.m_objExportLog.AddToLog(2536, True, Nothing, m_DomainName, Nothing)
            Dim fileData As String() = ReadFileData()
-		Dim index As Integer = 0
 		Dim zoneIndex As Integer = 0
 		Dim line As String
 		Dim splitStrings As String()
@@ -112,7 +111,7 @@ Public Class ZoneListData
 		Dim recordType As String
 		' Types are matched with IndexOf, so any substring of this list counts as a known
 		' type, not only whole names.
-		Dim domainListString As String = "SOA,MX,A,NS,CNAME"
+		Dim recordTypeListString As String = "SOA,MX,A,NS,CNAME"
 		'Read the file data line by line. Build the Class ZoneDetails for each domain.
 		For Each line In fileData
 			splitStrings = line.Split(New Char() {CType(vbTab, Char)})
@@ -133,12 +132,11 @@ Public Class ZoneListData
 
 			' IndexOf returns 0 for an empty string, so the empty check is what sends lines
 			' with a blank type to the SOA continuation branch.
-			If domainListString.IndexOf(recordType) >= 0 AndAlso recordType <> "" Then
+			If recordTypeListString.IndexOf(recordType) >= 0 AndAlso recordType <> "" Then
 
 				' Records attach to the zone opened by the most recent SOA line. The file must
 				' therefore start with an SOA line, or zoneIndex - 1 is -1 here.
 				m_domainList(zoneIndex - 1).AddDomainDetails(splitStrings(0), splitStrings(2), splitStrings(3))
-				index = index + 1
 			ElseIf recordType = "" Then
 				' Each continuation field gets a trailing "," so fields stay separated, and
 				' TrimSOARecord strips the end once all lines are read. Records of other types
